@@ -1,0 +1,52 @@
+Partial Class FormMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ButtonSync As System.Windows.Forms.Button
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents TreeViewFolders2 As JaldaRel.UI.FTTreeView
+    Friend WithEvents TreeViewFolders1 As JaldaRel.UI.FTTreeView
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents ButtonPST2 As System.Windows.Forms.Button
+    Friend WithEvents ButtonPST1 As System.Windows.Forms.Button
+    Friend WithEvents LinkLabelPST1 As System.Windows.Forms.LinkLabel
+    Friend WithEvents LinkLabelPST2 As System.Windows.Forms.LinkLabel
+    Friend WithEvents LabelLastSync As System.Windows.Forms.Label
+    Friend WithEvents CheckBoxMarked4Sync As System.Windows.Forms.CheckBox
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ActionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ButtonSettings As System.Windows.Forms.Button
+    Friend WithEvents ButtonLeftSync As System.Windows.Forms.Button
+    Friend WithEvents ButtonRightSync As System.Windows.Forms.Button
+    Friend WithEvents ButtonStopSync As System.Windows.Forms.Button
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ButtonExit As System.Windows.Forms.Button
+    Friend WithEvents LabelSt As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents LabelSyncDirection As System.Windows.Forms.Label
+    Friend WithEvents PictureBoxDirection As System.Windows.Forms.PictureBox
+    Friend WithEvents LabelStatus As System.Windows.Forms.Label
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents OpenPST1LeftSideToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenPST2RightSideToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseAllPSTToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SettingsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ShowOnlyMarkedFoldersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SynchronizeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RightSyncToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LeftSyncToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ActivateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutSync2PSTToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+End Class
