@@ -437,11 +437,11 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                                         End With
                                                                     Catch ex As Exception
                                                                         ' Only HRESULT -2147221235 (MAPI_E_NOT_ENOUGH_DISK)
-                                                                        ' becomes FTDiskSpaceException. Any other copy
+                                                                        ' becomes FTOutOfDiskSpaceException. Any other copy
                                                                         ' failure is swallowed here, and the database row is
                                                                         ' still added.
                                                                         If Marshal.GetHRForException(ex) = -2147221235 Then
-                                                                            Throw New FTDiskSpaceException(GetString("Errors", "NewItemCopyDiskSpace"), ex)
+                                                                            Throw New FTOutOfDiskSpaceException(GetString("Errors", "NewItemCopyDiskSpace"), ex)
                                                                         End If
                                                                     End Try
                                                                 Else
@@ -512,8 +512,8 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                     End If
                                                     LoopCounter += 1
                                                     ProgressPlus()
-                                                Catch ex As FTDiskSpaceException
-                                                    ' FTDiskSpaceException passes through unchanged.
+                                                Catch ex As FTOutOfDiskSpaceException
+                                                    ' FTOutOfDiskSpaceException passes through unchanged.
                                                     ' Everything else is rethrown as a plain exception
                                                     ' that carries only the message.
                                                     Throw ex
@@ -571,7 +571,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                                         End With
                                                                     Catch ex As Exception
                                                                         If Marshal.GetHRForException(ex) = -2147221235 Then
-                                                                            Throw New FTDiskSpaceException(GetString("Errors", "NewItemCopyDiskSpace"), ex)
+                                                                            Throw New FTOutOfDiskSpaceException(GetString("Errors", "NewItemCopyDiskSpace"), ex)
                                                                         End If
                                                                     End Try
                                                                 Else
@@ -637,7 +637,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                     End If
                                                     LoopCounter += 1
                                                     ProgressPlus()
-                                                Catch ex As FTDiskSpaceException
+                                                Catch ex As FTOutOfDiskSpaceException
                                                     Throw ex
                                                 Catch ex As Exception
                                                     Throw New Exception(ex.Message)
@@ -666,7 +666,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                 End Using
             End Using
 
-        Catch ex As FTDiskSpaceException
+        Catch ex As FTOutOfDiskSpaceException
             Throw ex
         Catch ex As Exception
             Throw New Exception(ex.Message & " in ProcessNewItems()")
@@ -1211,14 +1211,14 @@ Imports JaldaRel.Helpers.LanguageHelper
                                 End If
 
                             Catch ex As Exception
-                                ' Only the disk-full COM error escapes, as FTDiskSpaceException.
+                                ' Only the disk-full COM error escapes, as FTOutOfDiskSpaceException.
                                 ' Any other failure skips the entry, and ProgressPlus is not
                                 ' called for it.
                                 Dim tmpComException As COMException = TryCast(ex, COMException)
                                 If Not tmpComException Is Nothing Then
                                     If tmpComException.ErrorCode = -2147221235 Then
                                         'MAPI_E_NOT_ENOUGH_DISK
-                                        Throw New FTDiskSpaceException(GetString("Errors", "ModifiedItemCopyDiskSpace"), tmpComException)
+                                        Throw New FTOutOfDiskSpaceException(GetString("Errors", "ModifiedItemCopyDiskSpace"), tmpComException)
                                     End If
                                 End If
                             Finally
@@ -1234,7 +1234,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                     trans.Commit()
                 End Using
             End Using
-        Catch hr As FTDiskSpaceException
+        Catch hr As FTOutOfDiskSpaceException
             Throw hr
         Catch ex As Exception
             Throw New Exception(ex.Message & " in ProcessModifiedItems()")

@@ -72,12 +72,30 @@ Module FTGetStrings
         Return result
     End Function
 
-    Private Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" _
-        (ByVal lpApplicationName As String, _
-         ByVal lpKeyName As String, _
-         ByVal lpDefault As String, _
-         ByVal lpReturnedString As StringBuilder, _
-         ByVal nSize As Integer, _
-         ByVal lpFileName As String) As Integer
+    ''' <summary>
+    ''' Managed form of kernel32's GetPrivateProfileString, which exists only on Windows. Sections
+    ''' and keys are matched without regard to case, the key trimmed. The value, or lpDefault when
+    ''' the key is missing, is copied to lpReturnedString; the result is its length.
+    ''' </summary>
+    Private Function GetPrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String,
+                                             ByVal lpReturnedString As StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+        Dim Value As String = lpDefault
+        Dim InSection As Boolean = False
+        If IO.File.Exists(lpFileName) Then
+            For Each Line As String In IO.File.ReadAllLines(lpFileName)
+                Line = Line.Trim()
+                If Line.StartsWith("[") AndAlso Line.EndsWith("]") Then
+                    InSection = String.Equals(Line.Substring(1, Line.Length - 2).Trim(), lpApplicationName, StringComparison.OrdinalIgnoreCase)
+                ElseIf InSection AndAlso Line.IndexOf("=") > 0 AndAlso String.Equals(Line.Substring(0, Line.IndexOf("=")).Trim(), lpKeyName.Trim(), StringComparison.OrdinalIgnoreCase) Then
+                    Value = Line.Substring(Line.IndexOf("=") + 1).Trim()
+                    Exit For
+                End If
+            Next
+        End If
+        If Value.Length >= nSize Then Value = Value.Substring(0, nSize - 1)
+        lpReturnedString.Length = 0
+        lpReturnedString.Append(Value)
+        Return Value.Length
+    End Function
 
 End Module

@@ -46,6 +46,7 @@ Module FTMainVariables
     Public PSTNames As String
     Public DefaultPSTStorePath As String
     Public ActivationState As Integer
+    Public SQLConnection As System.Data.SQLite.SQLiteConnection
 #End Region
 
 #Region "public Functions"
@@ -213,6 +214,13 @@ Module FTMainVariables
             Throw New System.Exception("Error have been already logged in ModuleMains_CheckDate()")
         End Try
     End Function
+
+    ''' <summary>
+    ''' Writes a sync trace line to the program's log, at debug level.
+    ''' </summary>
+    Public Sub WriteToLogIfNeed(ByVal Text As String, ByVal Level As LogEntriesEnum)
+        If oLib4Team IsNot Nothing Then oLib4Team.LogMsg(Text, 0, "FTMainSync", JaldaRel.Licensing.Wrapper.ELogType.ltFiles, JaldaRel.Licensing.Wrapper.eLogLevel.DEBUG)
+    End Sub
 
     Public Sub ReleaseComObject(ByRef Reference As Object)
         Try

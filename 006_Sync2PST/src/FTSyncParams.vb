@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class FTSyncParams
     Public Enum FTSyncAction
-        Sync
+        Synchronize
         ApplyChanges
         FinishSync
     End Enum

@@ -174,11 +174,12 @@ Partial Public Class FormMain
     ''' </summary>
     ''' <remarks>the rest is handled by the formClosing event</remarks>
     REM = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = =
-    Private Sub ButtonExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonExit.Click
+    Private Sub ButtonExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonExit.Click, ExitToolStripMenuItem.Click, ExitToolStripMenuItem1.Click
 
         Try
             ' Exceptions from closing are swallowed here. The closing work itself happens in
             ' FormClosing.
+            ExitRequested = True
             Me.Close()
         Catch ex As Exception
         End Try
@@ -335,8 +336,8 @@ Partial Public Class FormMain
         Dim MsgBoxOpenPST As MsgBoxResult
 
         Try
-            'Register for restart
-            If IsVistaOrLater Then
+            'Register for restart; the call exists only on Windows
+            If IsVistaOrLater AndAlso Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 ' A nonzero result is only logged, and loading goes on without restart
                 ' registration. "/restart" is the argument CheckParametres checks for.
                 If CInt(RegisterApplicationRestart("/restart", 10)) <> 0 Then
@@ -579,7 +580,7 @@ Partial Public Class FormMain
     ''' Synchronizes the first PST with the second PST (tmpSyncDirection = 1)
     ''' </summary>
     REM = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = = =
-    Private Sub ButtonRightSync_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonRightSync.Click
+    Private Sub ButtonRightSync_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonRightSync.Click, RightSyncToolStripMenuItem.Click
 
         Try
             ' A manual start turns the open-PST warning back on.

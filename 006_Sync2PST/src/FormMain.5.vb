@@ -12,15 +12,6 @@ Partial Public Class FormMain
 
     'Required by the Windows Form Designer
 
-    Public Property SyncAgent() As FTOutlookSyncronizer
-        Get
-            Return _syncAgent
-        End Get
-        Set(ByVal value As FTOutlookSyncronizer)
-            _syncAgent = value
-        End Set
-    End Property
-
     Private Sub SettingsToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SettingsToolStripMenuItem1.Click
         Try
             ' ShowDialog on a form that is already visible throws InvalidOperationException, so an
@@ -58,13 +49,14 @@ Partial Public Class FormMain
     Private Sub NotifyIconTray_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIconTray.MouseClick
         Try
             If e.Button = Windows.Forms.MouseButtons.Left Then
-                If ActivationState <> 2 Then
+                If ActivationState <> ActivationStateEnum.TrialEnd Then
                     ' Toggling TopMost brings the window in front of other applications without
                     ' leaving it pinned on top.
                     Me.TopMost = True
                     Me.TopMost = False
                     Me.Show()
                     Me.WindowState = FormWindowState.Normal
+                    Me.ShowInTaskbar = True
                 End If
             End If
         Catch ex As Exception
@@ -314,7 +306,7 @@ Partial Public Class FormMain
     ''' </summary>
     Public Function UseIndexingThread() As Boolean
         Dim b As Integer = 1
-        If RegistryHelper.ReadRegistryValue(RegKeys.HKEY_CURRENT_USER, "Software\braveBex\Sync2PST", "IndexingThread", b) Then
+        If ReadRegistryValue(RegKeys.HKEY_CURRENT_USER, "Software\braveBex\Sync2PST", "IndexingThread", b) Then
             If b = 1 Then
                 Return True
             Else

@@ -115,7 +115,7 @@ Partial Public Class FormMain
         End Set
     End Property
 
-    Private Sub ButtonSync_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSync.Click
+    Private Sub ButtonSync_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSync.Click, SynchronizeToolStripMenuItem.Click
         Try
 
             ShowOpenPSTWarning = True
@@ -161,7 +161,7 @@ Partial Public Class FormMain
                 End If
             End If
 97:         If FoldersToSync.Count > 3 Then
-99:             If ActivationState() = ActivationStateEnum.TrialEnd Then
+99:             If ActivationState = ActivationStateEnum.TrialEnd Then
                     ' Reached only with more than three folder pairs, so up to three pairs still
                     ' sync after the trial ends.
                     MessageBox.Show(Me, LanguageHelper.GetString(Me.Name, "MsgBoxTrialOver"), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -194,7 +194,7 @@ Partial Public Class FormMain
 70:         DeletesRightCollection = New Collection
             ' The worker receives the direction, the pair keys, both data file paths and SyncID;
             ' results arrive through the new/modified/delete collections reset above.
-            SyncAgent.RunWorkerAsync(New FTSyncParams(SyncDirection, FoldersToSync, FTMainSettings.Default.PST1Path, FTMainSettings.Default.PST2Path, SyncID, FTSyncParams.FTSyncAction.Sync))
+            SyncAgent.RunWorkerAsync(New FTSyncParams(SyncDirection, FoldersToSync, FTMainSettings.Default.PST1Path, FTMainSettings.Default.PST2Path, SyncID, FTSyncParams.FTSyncAction.Synchronize))
 
         Catch ex As Exception
             If ErrLog IsNot Nothing Then

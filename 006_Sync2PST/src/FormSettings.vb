@@ -994,7 +994,7 @@ Public Class FormSettings
         ButtonApply.Enabled = True
     End Sub
 
-    Private Sub CheckBoxStartUp_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxStartUp_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxStartUp.CheckedChanged
         Try
             If IgnoreCheckEvent Then Exit Sub
             ButtonApply.Enabled = True

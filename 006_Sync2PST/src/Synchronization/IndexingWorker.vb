@@ -114,7 +114,7 @@ Public Class IndexingWorker
                     Exit While
                 End If
             End While
-        Catch ex As JaldaRel.FileSystem.FTDiskSpaceException
+        Catch ex As FTOutOfDiskSpaceException
             ' Disk space errors keep only their own message, while other errors are wrapped in the
             ' localized text. Both become e.Error and are rethrown by WaitForFinish.
             Throw New System.Exception(ex.Message)
