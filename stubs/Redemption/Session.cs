@@ -33,10 +33,12 @@ namespace Redemption
          LogonPstStore(path);
       }
 
-      /// <summary>Writes the store to disk and ends the session.</summary>
+      /// <summary>
+      /// Ends the session. Every committing call has already written the file, so nothing is written
+      /// here: a session kept open for reading must not overwrite what other sessions saved since.
+      /// </summary>
       public void Logoff()
       {
-         if (Stores.DefaultStore != null) Stores.DefaultStore.Data.Save();
          Stores.DefaultStore = null;
          LoggedOn = false;
       }

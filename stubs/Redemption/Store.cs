@@ -157,14 +157,14 @@ namespace Redemption
          }
       }
 
-      internal static void Write(XElement e, object v)
+      internal static void Write(XmlWriter w, object v)
       {
-         if (v is object[]) foreach (object o in (object[])v) e.Add(new XElement("v", o));
-         else if (v is byte[]) e.Value = MapiError.Hex((byte[])v);
-         else if (v is DateTime) e.Value = ((DateTime)v).ToString(TimeFormat, CultureInfo.InvariantCulture);
-         else if (v is bool) e.Value = (bool)v ? "true" : "false";
-         else if (v is double) e.Value = ((double)v).ToString("R", CultureInfo.InvariantCulture);
-         else e.Value = Convert.ToString(v, CultureInfo.InvariantCulture);
+         if (v is object[]) foreach (object o in (object[])v) w.WriteElementString("v", Convert.ToString(o));
+         else if (v is byte[]) w.WriteString(MapiError.Hex((byte[])v));
+         else if (v is DateTime) w.WriteString(((DateTime)v).ToString(TimeFormat, CultureInfo.InvariantCulture));
+         else if (v is bool) w.WriteString((bool)v ? "true" : "false");
+         else if (v is double) w.WriteString(((double)v).ToString("R", CultureInfo.InvariantCulture));
+         else w.WriteString(Convert.ToString(v, CultureInfo.InvariantCulture));
       }
    }
 
@@ -337,60 +337,79 @@ namespace Redemption
          }
       }
 
-      XElement WriteFolder(XElement e, FolderData f)
+      void WriteFolder(XmlWriter w, FolderData f)
       {
          foreach (var c in f.Children)
-            e.Add(WriteFolder(new XElement("folder", new XAttribute("nid", c.Nid), new XAttribute("name", c.Name),
-               new XAttribute("class", c.ContainerClass),
-               c.MessageClassOverride == null ? null : new XAttribute("messageClass", c.MessageClassOverride),
-               c.Hidden ? new XAttribute("hidden", true) : null,
-               c.DefaultKind == 0 ? null : new XAttribute("defaultFolder", c.DefaultKind)), c));
+         {
+            w.WriteStartElement("folder");
+            w.WriteAttributeString("nid", c.Nid.ToString());
+            w.WriteAttributeString("name", c.Name);
+            w.WriteAttributeString("class", c.ContainerClass);
+            if (c.MessageClassOverride != null) w.WriteAttributeString("messageClass", c.MessageClassOverride);
+            if (c.Hidden) w.WriteAttributeString("hidden", "true");
+            if (c.DefaultKind != 0) w.WriteAttributeString("defaultFolder", c.DefaultKind.ToString());
+            WriteFolder(w, c);
+            w.WriteEndElement();
+         }
          foreach (var m in f.Messages)
          {
-            var x = new XElement("message", new XAttribute("nid", m.Nid), m.Associated ? new XAttribute("associated", true) : null);
-            WriteProps(x, m.Props);
-            foreach (var r in m.Recipients) x.Add(WriteProps(new XElement("recipient"), r));
-            e.Add(x);
+            w.WriteStartElement("message");
+            w.WriteAttributeString("nid", m.Nid.ToString());
+            if (m.Associated) w.WriteAttributeString("associated", "true");
+            WriteProps(w, m.Props);
+            foreach (var r in m.Recipients)
+            {
+               w.WriteStartElement("recipient");
+               WriteProps(w, r);
+               w.WriteEndElement();
+            }
+            w.WriteEndElement();
          }
-         return e;
       }
 
-      XElement WriteProps(XElement e, Dictionary<int, object> bag)
+      void WriteProps(XmlWriter w, Dictionary<int, object> bag)
       {
          foreach (var kv in bag.OrderBy(kv => kv.Key))
          {
             int type = PropValue.TypeOf(kv.Value);
-            var p = new XElement("prop");
+            w.WriteStartElement("prop");
             if (kv.Key < P.FirstNamed)
-               p.Add(new XAttribute("tag", ((kv.Key << 16) | type).ToString("X8")));
+               w.WriteAttributeString("tag", ((kv.Key << 16) | type).ToString("X8"));
             else
             {
                string key = NameOf(kv.Key);
-               p.Add(new XAttribute("guid", key.Substring(0, 38)),
-                  new XAttribute(key[38] == '#' ? "lid" : "name", key.Substring(39)), new XAttribute("type", type.ToString("X4")));
+               w.WriteAttributeString("guid", key.Substring(0, 38));
+               w.WriteAttributeString(key[38] == '#' ? "lid" : "name", key.Substring(39));
+               w.WriteAttributeString("type", type.ToString("X4"));
             }
-            PropValue.Write(p, kv.Value);
-            e.Add(p);
+            PropValue.Write(w, kv.Value);
+            w.WriteEndElement();
          }
-         return e;
       }
 
       /// <summary>Writes the whole store to a temporary file and puts it in place of the old one.</summary>
       internal void Save()
       {
-         var root = new XElement("store", new XAttribute("guid", Guid.ToString("B").ToUpperInvariant()),
-            new XAttribute("name", Name), new XAttribute("format", Format), new XAttribute("nextNid", NextNid),
-            PasswordHash == null ? null : new XAttribute("passwordSha256", PasswordHash));
-         WriteFolder(root, Root);
          string tmp = Path + ".tmp";
          try
          {
-            new XDocument(root).Save(tmp);
+            using (var w = XmlWriter.Create(tmp, new XmlWriterSettings { Indent = true }))
+            {
+               w.WriteStartElement("store");
+               w.WriteAttributeString("guid", Guid.ToString("B").ToUpperInvariant());
+               w.WriteAttributeString("name", Name);
+               w.WriteAttributeString("format", Format.ToString());
+               w.WriteAttributeString("nextNid", NextNid.ToString());
+               if (PasswordHash != null) w.WriteAttributeString("passwordSha256", PasswordHash);
+               WriteFolder(w, Root);
+               w.WriteEndElement();
+            }
             if (File.Exists(Path)) File.Replace(tmp, Path, null);
             else File.Move(tmp, Path);
          }
          catch (IOException e) when ((e.HResult & 0xFFFF) == 0x70 || (e.HResult & 0xFFFF) == 0x27)
          {
+            File.Delete(tmp);   // the old file is intact; free the space the partial copy took
             throw MapiError.Make(MapiError.NotEnoughDisk, "MAPI_E_NOT_ENOUGH_DISK: " + e.Message);
          }
       }

@@ -1,0 +1,75 @@
+Imports JaldaRel.Database
+Imports JaldaRel.Helpers
+Imports Redemption
+Imports Sync2PST
+
+''' <summary>
+''' The program starts: FormMain's Load, the language file and the PST logon.
+''' </summary>
+Public Class StartTests
+
+    <Fact>
+    Public Sub FormMainLoadsDatabaseTextsAndBothPstTrees()
+        Dim Folder As String = TempFolder()
+        Dim Left As String = MakePst(Path.Combine(Folder, "left.pst"), "Inbox", "Calendar|IPF.Appointment")
+        Dim Right As String = MakePst(Path.Combine(Folder, "right.pst"), "Contacts|IPF.Contact")
+        RunOnUiThread(Sub()
+                          FTMainSettings.Default.PST1Path = Left
+                          FTMainSettings.Default.PST2Path = Right
+                          Dim Main As FormMain = Sync2PST.My.MyProject.Forms.FormMain
+                          Main.Show()
+                          Try
+                              Using Cnn = FTDbProvider.GetSQLConnection()
+                                  Cnn.Open()
+                                  Using Cmd = Cnn.CreateCommand()
+                                      Cmd.CommandText = "SELECT COUNT(*) FROM sqlite_master WHERE type = 'table' AND name IN ('tblSync', 'tblFolders', 'tblItems', 'tblStores')"
+                                      Assert.Equal(4L, CLng(Cmd.ExecuteScalar()))
+                                  End Using
+                              End Using
+                              Assert.Equal("Open PST 1...", Main.ButtonPST1.Text)
+                              Assert.Equal("Start Sync", Main.ButtonStopSync.Text)
+                              Assert.Equal({"Calendar", "Deleted Items", "Inbox"}, ChildNames(Main.TreeViewFolders1.Nodes(0)).OrderBy(Function(n) n).ToArray())
+                              Assert.Contains("Contacts", ChildNames(Main.TreeViewFolders2.Nodes(0)))
+                              Assert.True(Main.ButtonSync.Enabled)
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LanguageLookupIgnoresCaseTurnsBackslashNIntoLineBreakAndGivesEmptyForMissingKey()
+        Dim Ini As String = Path.Combine(Path.GetDirectoryName(GetType(FormMain).Assembly.Location), "English.ini")
+        Dim Original As String = File.ReadAllText(Ini)
+        Try
+            File.AppendAllText(Ini, vbCrLf & "[TestSection]" & vbCrLf & "  Two.Lines  = first\nsecond" & vbCrLf)
+            Assert.Equal("Open PST 1...", LanguageHelper.GetString("formmain", "BUTTONPST1.TEXT"))
+            Assert.Equal("first" & vbCr & "second", LanguageHelper.GetString("TESTSECTION", "two.lines"))
+            Assert.Equal("<------->", LanguageHelper.GetString("FormMain", "NoSuchKey"))
+        Finally
+            File.WriteAllText(Ini, Original)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LogonPstStoreOpensAProtectedStoreWithTheSavedPasswordAndFailsWithAWrongOne()
+        Dim Folder As String = TempFolder()
+        Dim PstPath As String = Path.Combine(Folder, "locked.pst")
+        Dim Creator As New RDOSession
+        Creator.LogonPstStore(PstPath, TxStoreKind.skPstUnicode, "locked", "secret")
+        Creator.Logoff()
+        FTDbProvider.InitDB(Path.Combine(Folder, "test.db"))
+        FTMainVariables.SQLConnection = FTDbProvider.GetSQLConnection()
+        FTPasswordProvider.AddPassword(PstPath, "secret")
+
+        Dim Password As String = ""
+        Dim Store As RDOStore = FTOutlookProvider.LogonPSTStore(New RDOSession, PstPath, TxStoreKind.skPstUnicode, Nothing, Password, False)
+        Assert.NotNull(Store)
+        Assert.Equal("secret", Password)
+
+        Dim Wrong As String = "wrong"
+        Dim ex = Assert.ThrowsAny(Of Exception)(Sub() FTOutlookProvider.LogonPSTStore(New RDOSession, PstPath, TxStoreKind.skPstUnicode, Nothing, Wrong, False))
+        Assert.True(CBool(FTPasswordProvider.IsPstPasswordProtected(ex.Message)))
+    End Sub
+
+End Class
