@@ -226,13 +226,12 @@ Partial Public Class FormMain
                                 SyncAgent.RunWorkerAsync(syncParams)
                             Else
                                 If Not TrayIcon Is Nothing Then TrayIcon.SetIcon(TrayIconState.EMPTY_MODE)
+                                ' Read by FormChanges when it loads.
+                                PSTNames = Links.GetPSTNames
                                 Dim f As New FormChanges(syncParams.DefaulFolderCollection)
                                 Dim res As DialogResult
                                 res = f.ShowDialog
                                 f.Dispose()
-                                ' Re-read after the dialog closes and before the apply pass
-                                ' starts.
-                                PSTNames = Links.GetPSTNames
                                 If Not TrayIcon Is Nothing Then TrayIcon.SetIcon(TrayIconState.APPLY_CHANGES_MODE)
                                 ' Any result other than OK, including closing the dialog, still
                                 ' runs the apply pass, but with ApplyAllChanges False.

@@ -101,7 +101,6 @@ Partial Public Class FormMain
             PictureBoxDirection.Visible = FileTime > 0
             ButtonStopSync.Image = PictureBoxDirection.Image
             StartSyncToolStripMenuItem.Image = PictureBoxDirection.Image
-            PSTNames = Links.GetPSTNames
             CheckPrevious()
         Catch ex As Exception
             If ErrLog IsNot Nothing Then ErrLog.Log(Err, ex.Message, "FormMain_DefinePSTSQL()")
