@@ -92,7 +92,7 @@ Public Class FTSettingsProvider
         Try
             ' The folder is created on first use. On failure this returns "", and Path.Combine
             ' then gives a bare file name relative to the current directory.
-            Dim dirInfo As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\braveBex\Sync2PST\Settings")
+            Dim dirInfo As New DirectoryInfo(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "braveBex", "Sync2PST", "Settings"))
             If Not dirInfo.Exists Then dirInfo.Create()
             Return dirInfo.FullName
         Catch ex As Exception

@@ -427,14 +427,14 @@ Partial Public Class FormMain
             tmpRdoSession = New RDOSession
             Dim PSTExists As Boolean = File.Exists(FilePath)
             Try
-                If (String.IsNullOrEmpty(Password)) Then
-                    Try 'IF PASS IS NOT NEEDED
-                        tmpRdoStore = FTOutlookProvider.LogonPSTStore(tmpRdoSession, FilePath, Redemption.TxStoreKind.skPstUnicode, Nothing, Password, SavePassword, True, False, False)
-                    Catch
-                    End Try
-                End If
+                Try
+                    tmpRdoStore = FTOutlookProvider.LogonPSTStore(tmpRdoSession, FilePath, Redemption.TxStoreKind.skPstUnicode, Nothing, Password, SavePassword, True, False, False)
+                Catch
+                End Try
 
                 TmpRdoStoreID = tmpRdoStore.EntryID
+                ' The password that opened the store belongs to this file.
+                If Not String.IsNullOrEmpty(Password) Then PstPassPath = FilePath
                 If PSTExists = False Then
                     If Not String.IsNullOrEmpty(PstName) Then tmpRdoStore.Name = PstName
                 End If

@@ -265,9 +265,9 @@ Partial Public Class FormMain
 
     Private Sub LinkLabelPST1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelPST1.LinkClicked
         Try
-            ' Opens the folder that holds the file: "C:\Data\mail.pst" opens "C:\Data\". A path
-            ' without "\" makes Substring throw, which is only logged.
-            System.Diagnostics.Process.Start(Links.FullPathLeft.Substring(0, Links.FullPathLeft.LastIndexOf("\")) + "\")
+            ' Opens the folder that holds the file: "C:\Data\mail.pst" opens "C:\Data\". A failure
+            ' is only logged.
+            System.Diagnostics.Process.Start(IO.Path.GetDirectoryName(Links.FullPathLeft) & IO.Path.DirectorySeparatorChar)
         Catch ex As Exception
             If FTMainVariables.ErrLog IsNot Nothing Then FTMainVariables.ErrLog.Log(Err, ex.Message, "FormMain_LinkLabelPST1_LinkClicked()")
         End Try
@@ -275,7 +275,7 @@ Partial Public Class FormMain
 
     Private Sub LinkLabelPST2_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabelPST2.LinkClicked
         Try
-            System.Diagnostics.Process.Start(Links.FullPathRight.Substring(0, Links.FullPathRight.LastIndexOf("\")) + "\")
+            System.Diagnostics.Process.Start(IO.Path.GetDirectoryName(Links.FullPathRight) & IO.Path.DirectorySeparatorChar)
         Catch ex As Exception
             If FTMainVariables.ErrLog IsNot Nothing Then FTMainVariables.ErrLog.Log(Err, ex.Message, "FormMain_LinkLabelPST2_LinkClicked()")
         End Try

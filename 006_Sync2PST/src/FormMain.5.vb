@@ -303,7 +303,7 @@ Partial Public Class FormMain
     ''' Returns False only when the IndexingThread value is read successfully and is not 1. A
     ''' missing value or a failed read gives True.
     ''' </summary>
-    Public Function UseIndexingThread() As Boolean
+    Public Shared Function UseIndexingThread() As Boolean
         Dim b As Integer = 1
         If ReadRegistryValue(RegKeys.HKEY_CURRENT_USER, "Software\braveBex\Sync2PST", "IndexingThread", b) Then
             If b = 1 Then
