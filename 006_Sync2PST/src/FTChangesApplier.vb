@@ -487,8 +487,8 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                                 tmpDataRow(4) = tmpRdoNewItem.LastModificationTime.ToFileTimeUtc()
                                                                 tmpDataRow(5) = DBNull.Value
                                                                 tmpDataRow(6) = tmpItem.EntryID
-                                                                tmpDataRow(7) = tmpItem.LeftSubject
-                                                                tmpDataRow(8) = tmpItem.LeftCompanyName
+                                                                tmpDataRow(7) = tmpItem.RightSubject
+                                                                tmpDataRow(8) = tmpItem.RightCompanyName
                                                                 tmpDataRow(9) = tmpItem.LastModified.ToFileTimeUtc()
                                                                 tmpDataRow(10) = DBNull.Value
                                                                 tmpDataRow(11) = tmpItem.FolderID

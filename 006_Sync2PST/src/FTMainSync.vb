@@ -1886,7 +1886,7 @@ Public Class FTMainSync
                     ' the stored time returned by the lookup, or when its unread state differs
                     ' from the stored one. Example: a stored 10:00 against a current 10:05
                     ' qualifies. Equal times with equal unread states do not.
-                    If Date.Compare(RightLastModTime, LastModificationTime2) > 0 _
+                    If Date.Compare(RightLastModTime, LastModificationTime1) > 0 _
                       Or UnRead1 <> UnReadRight Then
 
                         CurrentStep = 150
@@ -1942,7 +1942,7 @@ Public Class FTMainSync
                 If Not SyncDirection = FTSyncDirection.RightToLeft Then
                     CurrentStep = 260
 
-                    If Date.Compare(LeftLastModTime, LastModificationTime1) > 0 _
+                    If Date.Compare(LeftLastModTime, LastModificationTime2) > 0 _
                       Or UnRead2 <> UnReadLeft Then
 
                         CurrentStep = 270
@@ -2235,11 +2235,11 @@ Public Class FTMainSync
 
     ''' <summary>
     ''' Queues the right item as modified unless the same pair is already queued on the left. If it
-    ''' is, the right item replaces the left entry only when its modification time is later and
-    ''' IfConflict is 0; otherwise neither collection changes. Example: with the left entry queued
-    ''' at 10:00 and the right item at 11:00, IfConflict 0 removes the left entry and queues the
-    ''' right one. With the right item at 09:00 the left entry stays. Each collection is keyed by
-    ''' its own side's entry ID, so the cross-check looks up LeftEntryID in the left collection.
+    ''' is, the right item replaces the left entry when its modification time is later and
+    ''' IfConflict is 0 (newer wins), or earlier and IfConflict is 1 (older wins); otherwise neither
+    ''' collection changes. Example: with the left entry queued at 10:00 and the right item at
+    ''' 11:00, IfConflict 0 removes the left entry and queues the right one. Each collection is keyed
+    ''' by its own side's entry ID, so the cross-check looks up LeftEntryID in the left collection.
     ''' </summary>
     Private Sub AddModifiedRightItem(ByVal LeftEntryID As String, ByVal RightEntryID As String, ByVal RightLastModTime As Date, _
     ByRef tmpItem As FTItem, ByRef Settings As Object, ByVal IfConflict As Long)
@@ -2249,28 +2249,26 @@ Public Class FTMainSync
             If Not ModifiedItemsRightCollection Is Nothing Then
                 If ModifiedItemsLeftCollection.Contains(LeftEntryID) Then
                     CurrentStep = 245
-                    If RightLastModTime > ModifiedItemsLeftCollection(LeftEntryID).LastModified Then
+                    If (RightLastModTime > ModifiedItemsLeftCollection(LeftEntryID).LastModified) = (IfConflict = 0) Then
                         CurrentStep = 247
-                        If IfConflict = 0 Then
-                            Try
-                                CurrentStep = 375
-                                ModifiedItemsLeftCollection.Remove(LeftEntryID)
+                        Try
+                            CurrentStep = 375
+                            ModifiedItemsLeftCollection.Remove(LeftEntryID)
 
-                            Catch
+                        Catch
 
-                            End Try
-                            Try
-                                CurrentStep = 360
+                        End Try
+                        Try
+                            CurrentStep = 360
 
-                                If Not ModifiedItemsRightCollection.Contains(RightEntryID) Then
-                                    CurrentStep = 370
-                                    ModifiedItemsRightCollection.Add(tmpItem, RightEntryID)
-                                End If
+                            If Not ModifiedItemsRightCollection.Contains(RightEntryID) Then
+                                CurrentStep = 370
+                                ModifiedItemsRightCollection.Add(tmpItem, RightEntryID)
+                            End If
 
-                            Catch
+                        Catch
 
-                            End Try
-                        End If
+                        End Try
                     End If
                 Else
                     Try
@@ -2296,7 +2294,8 @@ Public Class FTMainSync
 
     ''' <summary>
     ''' Mirror of AddModifiedRightItem. A left change displaces a queued right change of the same
-    ''' pair only when it is later and IfConflict is 0. Otherwise nothing is added.
+    ''' pair when it is later and IfConflict is 0, or earlier and IfConflict is 1. Otherwise nothing
+    ''' is added.
     ''' </summary>
     Private Sub AddModifiedLeftItem(ByVal LeftEntryID As String, ByVal RightEntryID As String, ByVal LeftLastModTime As Date, ByRef tmpItem As FTItem _
     , ByRef Settings As Object, ByVal IfConflict As Long)
@@ -2306,26 +2305,24 @@ Public Class FTMainSync
             CurrentStep = 360
             If Not ModifiedItemsLeftCollection Is Nothing Then
                 If ModifiedItemsRightCollection.Contains(RightEntryID) Then
-                    If LeftLastModTime > ModifiedItemsRightCollection(RightEntryID).LastModified Then
-                        If IfConflict = 0 Then
-                            Try
-                                CurrentStep = 367
-                                ModifiedItemsRightCollection.Remove(RightEntryID)
-                            Catch
+                    If (LeftLastModTime > ModifiedItemsRightCollection(RightEntryID).LastModified) = (IfConflict = 0) Then
+                        Try
+                            CurrentStep = 367
+                            ModifiedItemsRightCollection.Remove(RightEntryID)
+                        Catch
 
-                            End Try
-                            Try
-                                CurrentStep = 364
+                        End Try
+                        Try
+                            CurrentStep = 364
 
-                                If Not ModifiedItemsLeftCollection.Contains(LeftEntryID) Then
-                                    CurrentStep = 365
-                                    ModifiedItemsLeftCollection.Add(tmpItem, LeftEntryID)
-                                End If
+                            If Not ModifiedItemsLeftCollection.Contains(LeftEntryID) Then
+                                CurrentStep = 365
+                                ModifiedItemsLeftCollection.Add(tmpItem, LeftEntryID)
+                            End If
 
-                            Catch
+                        Catch
 
-                            End Try
-                        End If
+                        End Try
                     End If
                 Else
                     Try

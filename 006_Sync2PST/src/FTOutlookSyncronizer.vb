@@ -137,9 +137,8 @@ Public Class FTOutlookSyncronizer : Inherits BackgroundWorker
         Dim StoreRight As RDOStore = Nothing
         Dim a As Integer
         Try
-            If Me.AppChanges Is Nothing Then
-                Me.AppChanges = New FTChangesApplier
-            End If
+            ' A new applier each time, so a cancel flag left from an earlier run is not carried over.
+            Me.AppChanges = New FTChangesApplier
 
             If AppChanges.GetItemsCount() <= 0 Then
                 Me.AppChanges = Nothing
@@ -315,9 +314,10 @@ Public Class FTOutlookSyncronizer : Inherits BackgroundWorker
                             DefaultFolders = FolderPair.Split(CChar("%"))
 
                             If Not DefaultFolders(0) = "" Then
-                                ' A pair that names the store itself is not compared; only its
-                                ' tblFolder record is updated.
-                                If DefaultFolders(0) = StoreLeft.EntryID Then
+                                ' A pair of the top folders (the trees' root nodes) stands for the
+                                ' stores: it is not compared; only its tblFolder record is updated,
+                                ' under the store IDs.
+                                If DefaultFolders(0) = StoreLeft.IPMRootFolder.EntryID Then
                                     Me.Synchronizer.UpdateTblFolder(StoreLeft.EntryID, StoreRight.EntryID, SyncParams.SyncID)
                                     GoTo NextIteration
                                 End If
@@ -330,7 +330,7 @@ Public Class FTOutlookSyncronizer : Inherits BackgroundWorker
 
 
                             If Not DefaultFolders(1) = "" Then
-                                If DefaultFolders(1) = StoreRight.EntryID Then
+                                If DefaultFolders(1) = StoreRight.IPMRootFolder.EntryID Then
                                     Me.Synchronizer.UpdateTblFolder(StoreLeft.EntryID, StoreRight.EntryID, SyncParams.SyncID)
                                     GoTo NextIteration
                                 End If

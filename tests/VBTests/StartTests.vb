@@ -14,10 +14,7 @@ Public Class StartTests
         Dim Left As String = MakePst(Path.Combine(Folder, "left.pst"), "Inbox", "Calendar|IPF.Appointment")
         Dim Right As String = MakePst(Path.Combine(Folder, "right.pst"), "Contacts|IPF.Contact")
         RunOnUiThread(Sub()
-                          FTMainSettings.Default.PST1Path = Left
-                          FTMainSettings.Default.PST2Path = Right
-                          Dim Main As FormMain = Sync2PST.My.MyProject.Forms.FormMain
-                          Main.Show()
+                          Dim Main As FormMain = ShowMain(Left, Right)
                           Try
                               Using Cnn = FTDbProvider.GetSQLConnection()
                                   Cnn.Open()

@@ -1,24 +1,41 @@
 Imports System.Threading
 Imports Redemption
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
-''' Runs a test's steps on its own STA thread, as the program's window thread, with a fresh
-''' settings and database folder, and makes stand-in PST files.
+''' Runs a test's steps on the window thread, and makes and reads
+''' stand-in PST files.
 ''' </summary>
 Public Module TestHelpers
 
+    Private Invoker As Control
+
+    ''' <summary>
+    ''' Runs the steps on the one window thread of the test run, as the program has one.
+    ''' </summary>
     Public Sub RunOnUiThread(ByVal Steps As Action)
+        If Invoker Is Nothing Then
+            Dim Ready As New ManualResetEvent(False)
+            Dim UiThread As New Thread(Sub()
+                                           Invoker = New Control
+                                           Invoker.CreateControl()
+                                           Ready.Set()
+                                           Application.Run()
+                                       End Sub)
+            UiThread.IsBackground = True
+            UiThread.SetApartmentState(ApartmentState.STA)
+            UiThread.Start()
+            Ready.WaitOne()
+        End If
         Dim Failure As Exception = Nothing
-        Dim T As New Thread(Sub()
-                                Try
-                                    Steps()
-                                Catch ex As Exception
-                                    Failure = ex
-                                End Try
-                            End Sub)
-        T.SetApartmentState(ApartmentState.STA)
-        T.Start()
-        T.Join()
+        Invoker.Invoke(New MethodInvoker(Sub()
+                                             Try
+                                                 Steps()
+                                             Catch ex As Exception
+                                                 Failure = ex
+                                             End Try
+                                         End Sub))
         If Failure IsNot Nothing Then Throw New Exception(Failure.ToString(), Failure)
     End Sub
 
@@ -50,8 +67,89 @@ Public Module TestHelpers
         Return FilePath
     End Function
 
+    ''' <summary>Adds a mail with that subject to the named top folder of a PST file.</summary>
+    Public Sub AddMail(ByVal FilePath As String, ByVal FolderName As String, ByVal Subject As String)
+        Dim Session As New RDOSession
+        Dim Mail As RDOMail = Session.LogonPstStore(FilePath).IPMRootFolder.Folders(FolderName).Items.Add("IPM.Note")
+        Mail.Fields(&H37001E) = Subject
+        Mail.Save()
+        Session.Logoff()
+    End Sub
+
+    ''' <summary>The subjects in the named top folder of a PST file, sorted.</summary>
+    Public Function Subjects(ByVal FilePath As String, ByVal FolderName As String) As String()
+        Dim Session As New RDOSession
+        Dim Result As String() = Session.LogonPstStore(FilePath).IPMRootFolder.Folders(FolderName).Items.Cast(Of RDOMail).Select(Function(m) m.Subject).OrderBy(Function(x) x).ToArray()
+        Session.Logoff()
+        Return Result
+    End Function
+
     Public Function ChildNames(ByVal Node As TreeNode) As String()
         Return Node.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
     End Function
+
+    ''' <summary>Shows the main window on the PST files of the settings, as a start does.</summary>
+    Public Function ShowMain(ByVal Left As String, ByVal Right As String) As Sync2PST.FormMain
+        ' A new process starts with no store open.
+        Sync2PST.FTMainVariables.tmpRdoStoreID1 = ""
+        Sync2PST.FTMainVariables.tmpRdoStoreID2 = ""
+        JaldaRel.StoreAccess.FTStoreProvider.Reset()
+        Sync2PST.FTMainSettings.Default.PST1Path = Left
+        Sync2PST.FTMainSettings.Default.PST2Path = Right
+        Dim Main As Sync2PST.FormMain = Sync2PST.My.MyProject.Forms.FormMain
+        Main.Show()
+        Return Main
+    End Function
+
+    ''' <summary>Runs a sync command and waits until all its passes are done.</summary>
+    Public Sub SyncBy(ByVal Main As Sync2PST.FormMain, ByVal Command As Action)
+        Command()
+        WaitFor(Function() CInt(Main.ButtonStopSync.Tag) = 0)
+    End Sub
+
+End Module
+
+''' <summary>
+''' Answers the program's dialogs and message boxes as a user would.
+''' </summary>
+Public Module DialogHelpers
+
+    ''' <summary>Acts on the next modal window that opens on this thread.</summary>
+    Public Sub WhenDialogShows(ByVal Act As Action(Of Form))
+        Dim Known As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+        Dim Poll As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler Poll.Tick, Sub()
+                                  Dim Dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.Modal AndAlso Not Known.Contains(f))
+                                  If Dialog Is Nothing Then Exit Sub
+                                  Poll.Stop()
+                                  Act(Dialog)
+                              End Sub
+        Poll.Start()
+    End Sub
+
+    Public Function AllControls(ByVal Parent As Control) As IEnumerable(Of Control)
+        Return Parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    Public Sub ClickButton(ByVal Dialog As Form, ByVal Text As String)
+        AllControls(Dialog).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = Text).PerformClick()
+    End Sub
+
+    ''' <summary>Answers the next message box with the button of that text; Seen gets its texts.</summary>
+    Public Sub Answer(ByVal ButtonText As String, Optional ByVal Seen As List(Of String) = Nothing)
+        WhenDialogShows(Sub(d)
+                            If Seen IsNot Nothing Then Seen.Add(String.Join(" ", AllControls(d).Select(Function(c) c.Text)) & " " & d.Text)
+                            ClickButton(d, ButtonText)
+                        End Sub)
+    End Sub
+
+    ''' <summary>Picks a file in the next file dialog; AlsoThen prepares for what the pick opens.</summary>
+    Public Sub ChooseFile(ByVal FilePath As String, Optional ByVal AlsoThen As Action = Nothing)
+        WhenDialogShows(Sub(d)
+                            If AlsoThen IsNot Nothing Then AlsoThen()
+                            AllControls(d).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FilePath
+                            ClickButton(d, "Open")
+                        End Sub)
+    End Sub
 
 End Module

@@ -1,0 +1,189 @@
+Imports JaldaRel.Database
+Imports Redemption
+Imports Sync2PST
+
+''' <summary>
+''' The jobs of the main window, its dialogs and the tray, driven through their own handlers on
+''' stand-in PST files.
+''' </summary>
+Public Class JobTests
+
+    Private ReadOnly Folder As String = TempFolder()
+
+    Private Function Pst(ByVal Name As String) As String
+        Return MakePst(Path.Combine(Folder, Name & ".pst"), "Inbox", "Calendar|IPF.Appointment")
+    End Function
+
+#Region " Opening and closing PST files "
+
+    <Fact>
+    Public Sub OpensPstFilesFromTheButtonAndTheFileMenu()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain("", "")
+                          Try
+                              Assert.False(Main.ButtonSync.Enabled)
+                              ChooseFile(Left)
+                              Main.ButtonPST1.PerformClick()
+                              ChooseFile(Right)
+                              Main.OpenPST2RightSideToolStripMenuItem.PerformClick()
+                              Assert.Equal("left", Main.TreeViewFolders1.Nodes(0).Text)
+                              Assert.Equal("right", Main.TreeViewFolders2.Nodes(0).Text)
+                              Assert.Equal(Right, FTMainSettings.Default.PST2Path)
+                              Assert.True(Main.ButtonSync.Enabled)
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CreatesAMissingFileAfterTheQuestionAndRefusesTheSameFileOnBothSides()
+        Dim Right As String = Pst("right"), Created As String = Path.Combine(Folder, "new.pst")
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain("", Right)
+                          Try
+                              Dim Seen As New List(Of String)
+                              ChooseFile(Created, Sub() Answer("Yes", Seen))
+                              Main.ButtonPST1.PerformClick()
+                              Assert.True(File.Exists(Created))
+                              Assert.Equal(Created, FTMainSettings.Default.PST1Path)
+                              Assert.Contains("Deleted Items", ChildNames(Main.TreeViewFolders1.Nodes(0)))
+
+                              ChooseFile(Right, Sub() Answer("OK", Seen))
+                              Main.ButtonPST1.PerformClick()
+                              Assert.Equal(2, Seen.Count)
+                              Assert.Equal(Created, FTMainSettings.Default.PST1Path)
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AsksForThePasswordOfAProtectedFileAndSavesItWhenTicked()
+        Dim Locked As String = Path.Combine(Folder, "locked.pst")
+        Dim Creator As New RDOSession
+        Creator.LogonPstStore(Locked, TxStoreKind.skPstUnicode, "locked", "secret")
+        Creator.Logoff()
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain("", "")
+                          Try
+                              ChooseFile(Locked, Sub() WhenDialogShows(Sub(Logon)
+                                                                           AllControls(Logon).OfType(Of TextBox).First().Text = "secret"
+                                                                           AllControls(Logon).OfType(Of CheckBox).First().Checked = True
+                                                                           ClickButton(Logon, "OK")
+                                                                       End Sub))
+                              Main.ButtonPST2.PerformClick()
+                              Assert.Equal("locked", Main.TreeViewFolders2.Nodes(0).Text)
+                              Assert.Equal("secret", FTPasswordProvider.GetPassword(Locked))
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CloseAllEmptiesBothSides()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain(Left, Right)
+                          Try
+                              Main.CloseAllPSTToolStripMenuItem.PerformClick()
+                              Assert.Equal(0, Main.TreeViewFolders1.Nodes.Count + Main.TreeViewFolders2.Nodes.Count)
+                              Assert.Equal("", FTMainSettings.Default.PST1Path)
+                              Assert.False(Main.ButtonSync.Enabled)
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+#End Region
+
+#Region " Folders "
+
+    <Fact>
+    Public Sub TickingAFolderTicksItsPairAndShowOnlyMarkedFoldersHidesTheRest()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain(Left, Right)
+                          Try
+                              Dim Inbox1 As TreeNode = Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox")
+                              Inbox1.Checked = True
+                              Dim Inbox2 As TreeNode = Main.TreeViewFolders2.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox")
+                              Assert.True(Inbox2.Checked)
+
+                              Main.ShowOnlyMarkedFoldersToolStripMenuItem.PerformClick()
+                              Assert.True(Main.CheckBoxMarked4Sync.Checked)
+                              Assert.Equal({"Inbox"}, ChildNames(Main.TreeViewFolders2.Nodes(0)))
+                              Main.ShowOnlyMarkedFoldersToolStripMenuItem.PerformClick()
+                              Assert.Equal(3, Main.TreeViewFolders2.Nodes(0).Nodes.Count)
+                              Assert.True(Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked)
+
+                              Main.TreeViewFolders1.Nodes(0).Checked = True
+                              Assert.True(Main.TreeViewFolders2.Nodes(0).Nodes.Cast(Of TreeNode).All(Function(n) n.Checked))
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+#End Region
+
+#Region " Synchronizing "
+
+    Private Sub TickInbox(ByVal Main As FormMain)
+        Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked = True
+    End Sub
+
+    <Fact>
+    Public Sub SyncsBothWaysAndShowsTheLastSyncTime()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        AddMail(Left, "Inbox", "from left")
+        AddMail(Right, "Inbox", "from right")
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain(Left, Right)
+                          Try
+                              TickInbox(Main)
+                              SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
+                              Assert.Equal({"from left", "from right"}, Subjects(Right, "Inbox"))
+                              Assert.Equal({"from left", "from right"}, Subjects(Left, "Inbox"))
+                              Assert.StartsWith("Last synchronization: ", Main.LabelLastSync.Text)
+                              Assert.True(Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked)
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SyncsOneWayFromTheActionsMenuTheLeftButtonAndTheTrayMenu()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        AddMail(Left, "Inbox", "left 1")
+        AddMail(Right, "Inbox", "right 1")
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain(Left, Right)
+                          Try
+                              TickInbox(Main)
+                              SyncBy(Main, Sub() Main.RightSyncToolStripMenuItem.PerformClick())
+                              Assert.Equal({"left 1", "right 1"}, Subjects(Right, "Inbox"))
+                              Assert.Equal({"left 1"}, Subjects(Left, "Inbox"))
+
+                              SyncBy(Main, Sub() Main.ButtonLeftSync.PerformClick())
+                              Assert.Equal({"left 1", "right 1"}, Subjects(Left, "Inbox"))
+
+                              AddMail(Right, "Inbox", "right 2")
+                              AddMail(Left, "Inbox", "left 2")
+                              SyncBy(Main, Sub() Main.StartSyncToolStripMenuItem.PerformClick())
+                              Assert.Contains("right 2", Subjects(Left, "Inbox"))
+                              Assert.DoesNotContain("left 2", Subjects(Right, "Inbox"))
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+#End Region
+
+End Class
