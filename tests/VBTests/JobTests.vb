@@ -186,4 +186,77 @@ Public Class JobTests
 
 #End Region
 
+#Region " Found Changes "
+
+    Private Function ChangesLoaded(ByVal Dialog As Form) As Boolean
+        Return CType(Dialog, FormChanges).ToolStripStatusLabel1.Text = "Loading complete"
+    End Function
+
+    Private Function RowOf(ByVal Changes As FormChanges, ByVal Subject As String) As DataGridViewRow
+        Return Changes.DataGridViewChanges.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) Subject.Equals(c.Value)))
+    End Function
+
+    <Fact>
+    Public Sub FoundChangesOpensAnItemAndAppliesOnlyTheTickedChanges()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        AddMail(Left, "Inbox", "keep")
+        AddMail(Right, "Inbox", "skip")
+        RunOnUiThread(Sub()
+                          SettingsFormSettings.Default.CheckShowChanges = False
+                          Dim Main As FormMain = ShowMain(Left, Right)
+                          Try
+                              TickInbox(Main)
+                              Dim Opened As Boolean = False
+                              WhenDialogShows(Sub(d)
+                                                  Dim Changes As FormChanges = CType(d, FormChanges)
+                                                  Assert.Equal(2, Changes.DataGridViewChanges.Rows.Count)
+                                                  Dim Skip As DataGridViewRow = RowOf(Changes, "skip")
+                                                  Changes.DataGridViewChanges.ClearSelection()
+                                                  Skip.Selected = True
+                                                  Changes.OpenItemToolStripMenuItem.PerformClick()
+                                                  Dim Item As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = "skip")
+                                                  Opened = Item IsNot Nothing
+                                                  If Opened Then Item.Close()
+                                                  Changes.DataGridViewChanges.CurrentCell = Skip.Cells(0)
+                                                  CType(Skip.Cells(0), IDataGridViewEditingCell).EditingCellFormattedValue = False
+                                                  Raise(Changes.DataGridViewChanges, "OnCellContentClick", New DataGridViewCellEventArgs(0, Skip.Index))
+                                                  Changes.ButtonApply.PerformClick()
+                                              End Sub, AddressOf ChangesLoaded)
+                              SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
+                              Assert.True(Opened)
+                              Assert.Equal({"keep", "skip"}, Subjects(Right, "Inbox"))
+                              Assert.Equal({"keep"}, Subjects(Left, "Inbox"))
+                          Finally
+                              SettingsFormSettings.Default.CheckShowChanges = True
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CancellingFoundChangesAppliesNothingAndDoNotShowAgainIsSaved()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        AddMail(Left, "Inbox", "new left")
+        RunOnUiThread(Sub()
+                          SettingsFormSettings.Default.CheckShowChanges = False
+                          Dim Main As FormMain = ShowMain(Left, Right)
+                          Try
+                              TickInbox(Main)
+                              WhenDialogShows(Sub(d)
+                                                  Dim Changes As FormChanges = CType(d, FormChanges)
+                                                  Raise(Changes.CheckBoxShow, "OnClick", EventArgs.Empty)
+                                                  Changes.ButtonCancel.PerformClick()
+                                              End Sub, AddressOf ChangesLoaded)
+                              SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
+                              Assert.Empty(Subjects(Right, "Inbox"))
+                              Assert.True(SettingsFormSettings.Default.CheckShowChanges)
+                          Finally
+                              SettingsFormSettings.Default.CheckShowChanges = True
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+#End Region
+
 End Class

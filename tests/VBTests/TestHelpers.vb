@@ -36,6 +36,8 @@ Public Module TestHelpers
                                                  Failure = ex
                                              End Try
                                          End Sub))
+        If DialogFailure IsNot Nothing Then Failure = DialogFailure
+        DialogFailure = Nothing
         If Failure IsNot Nothing Then Throw New Exception(Failure.ToString(), Failure)
     End Sub
 
@@ -114,15 +116,23 @@ End Module
 ''' </summary>
 Public Module DialogHelpers
 
-    ''' <summary>Acts on the next modal window that opens on this thread.</summary>
-    Public Sub WhenDialogShows(ByVal Act As Action(Of Form))
+    ''' <summary>What went wrong while a dialog was answered; RunOnUiThread reports it.</summary>
+    Public DialogFailure As Exception
+
+    ''' <summary>Acts on the next modal window that opens on this thread, once Ready says it is.</summary>
+    Public Sub WhenDialogShows(ByVal Act As Action(Of Form), Optional ByVal Ready As Func(Of Form, Boolean) = Nothing)
         Dim Known As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
         Dim Poll As New System.Windows.Forms.Timer With {.Interval = 100}
         AddHandler Poll.Tick, Sub()
                                   Dim Dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.Modal AndAlso Not Known.Contains(f))
-                                  If Dialog Is Nothing Then Exit Sub
+                                  If Dialog Is Nothing OrElse (Ready IsNot Nothing AndAlso Not Ready(Dialog)) Then Exit Sub
                                   Poll.Stop()
-                                  Act(Dialog)
+                                  Try
+                                      Act(Dialog)
+                                  Catch ex As Exception
+                                      DialogFailure = ex
+                                      Dialog.Close()
+                                  End Try
                               End Sub
         Poll.Start()
     End Sub
@@ -150,6 +160,11 @@ Public Module DialogHelpers
                             AllControls(d).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FilePath
                             ClickButton(d, "Open")
                         End Sub)
+    End Sub
+
+    ''' <summary>Raises a control's event the way a mouse click on it does.</summary>
+    Public Sub Raise(ByVal Target As Control, ByVal OnEvent As String, ByVal Args As EventArgs)
+        Target.GetType().GetMethod(OnEvent, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Target, {Args})
     End Sub
 
 End Module
