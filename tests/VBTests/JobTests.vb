@@ -259,4 +259,153 @@ Public Class JobTests
 
 #End Region
 
+#Region " Settings and schedule "
+
+    <Fact>
+    Public Sub SettingsSaveTheScheduleAndAFilterAndStartTheTimer()
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain("", "")
+                          Dim Seen As New List(Of String)
+                          Try
+                              WhenDialogShows(Sub(d)
+                                                  Dim Settings As FormSettings = CType(d, FormSettings)
+                                                  Settings.RadioButtonAutomatically.Checked = True
+                                                  Settings.RadioButtonHourly.Checked = True
+                                                  Settings.ComboBoxTab1Every.SelectedIndex = 0
+                                                  Answer("OK", Seen)
+                                                  Settings.ButtonHelp.PerformClick()
+                                                  WhenDialogShows(Sub(Filters)
+                                                                      CType(Filters, FormEmailFilters).CheckBoxExcludePrivate.Checked = True
+                                                                      ClickButton(Filters, "OK")
+                                                                      ClickButton(Settings, "OK")
+                                                                  End Sub)
+                                                  Settings.TabControl1.SelectedIndex = 1
+                                                  Settings.ButtonEmailFilters.PerformClick()
+                                              End Sub)
+                              Main.ButtonSettings.PerformClick()
+                              Assert.Contains("Synchronization_Schedule.htm", Seen.Single())
+                              Assert.False(SettingsEmailFilter.Default.SyncPrivate)
+                              Assert.True(Main.Timer1.Enabled)
+                              Assert.Equal(5 * 60 * 1000, Main.Timer1.Interval)
+                          Finally
+                              SettingsFormSettings.Default.UpdateManually = True
+                              SettingsEmailFilter.Default.SyncPrivate = True
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheTimerStartsAnHourlySync()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        AddMail(Left, "Inbox", "scheduled")
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain(Left, Right)
+                          Try
+                              TickInbox(Main)
+                              SettingsFormSettings.Default.UpdateManually = False
+                              SettingsFormSettings.Default.UpdateHourly = True
+                              SettingsFormSettings.Default.EverySeconds = 1
+                              Main.SetTimer()
+                              WaitFor(Function() CInt(Main.ButtonStopSync.Tag) = 1)
+                              SettingsFormSettings.Default.UpdateManually = True
+                              Main.SetTimer()
+                              WaitFor(Function() CInt(Main.ButtonStopSync.Tag) = 0)
+                              Assert.Equal({"scheduled"}, Subjects(Right, "Inbox"))
+                          Finally
+                              SettingsFormSettings.Default.UpdateManually = True
+                              SettingsFormSettings.Default.UpdateHourly = False
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+#End Region
+
+#Region " Tray, licence and help "
+
+    <Fact>
+    Public Sub ClosingTheWindowKeepsItInTheTrayAndExitEndsIt()
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain("", "")
+                          Try
+                              Assert.NotNull(Main.NotifyIconTray.Icon)
+                              Main.Close()
+                              Assert.False(Main.IsDisposed)
+                              Assert.False(Main.Visible)
+                              ' The trial has ended, so the tray does not bring the window back.
+                              Main.OpenSync2PSTToolStripMenuItem.PerformClick()
+                              Main.HandleNextInstace()
+                              Assert.False(Main.Visible)
+                              Main.ExitToolStripMenuItem1.PerformClick()
+                              Assert.True(Main.IsDisposed)
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HelpReportActivateAndAboutGoThroughTheLicensingLibrary()
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain("", "")
+                          Dim Seen As New List(Of String)
+                          Try
+                              For Each Item As ToolStripMenuItem In {Main.HelpToolStripMenuItem1, Main.ReportAProblemToolStripMenuItem, Main.ActivateToolStripMenuItem, Main.AboutSync2PSTToolStripMenuItem}
+                                  Answer("OK", Seen)
+                                  Item.PerformClick()
+                              Next
+                              Assert.Contains("overview.htm", Seen(0))
+                              Assert.Contains("not sent", Seen(1))
+                              Assert.Contains("refused", Seen(2))
+                              Assert.Equal(ActivationStateEnum.TrialEnd, CType(FTMainVariables.ActivationState, ActivationStateEnum))
+                              Assert.Contains("Sync2PST", Seen(3))
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AfterTheTrialASyncOfMoreThanThreeFolderPairsIsRefused()
+        Dim Left As String = MakePst(Path.Combine(Folder, "left.pst"), "A", "B", "C", "D")
+        Dim Right As String = MakePst(Path.Combine(Folder, "right.pst"), "A", "B", "C", "D")
+        AddMail(Left, "A", "not copied")
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain(Left, Right)
+                          Dim Seen As New List(Of String)
+                          Try
+                              Main.TreeViewFolders1.Nodes(0).Checked = True
+                              Answer("OK", Seen)
+                              SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
+                              WaitFor(Function() Seen.Count = 1)
+                              Assert.Contains("trial", Seen(0))
+                              Assert.Empty(Subjects(Right, "A"))
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AFileThatCannotBeOpenedIsReportedAndLogged()
+        Dim Broken As String = Path.Combine(Folder, "broken.pst")
+        File.WriteAllText(Broken, "not a store")
+        RunOnUiThread(Sub()
+                          Dim Main As FormMain = ShowMain("", "")
+                          Dim Seen As New List(Of String)
+                          Try
+                              ChooseFile(Broken, Sub() Answer("OK", Seen))
+                              Main.ButtonPST1.PerformClick()
+                              Assert.Contains(Broken, Seen.Single())
+                              Assert.Equal(0, Main.TreeViewFolders1.Nodes.Count)
+                              Assert.Contains("FormMain_OpenPST()", File.ReadAllText(FTMainVariables.oLib4Team.LogFile))
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+#End Region
+
 End Class

@@ -148,7 +148,9 @@ Public Module DialogHelpers
     ''' <summary>Answers the next message box with the button of that text; Seen gets its texts.</summary>
     Public Sub Answer(ByVal ButtonText As String, Optional ByVal Seen As List(Of String) = Nothing)
         WhenDialogShows(Sub(d)
-                            If Seen IsNot Nothing Then Seen.Add(String.Join(" ", AllControls(d).Select(Function(c) c.Text)) & " " & d.Text)
+                            ' A message box draws its text itself and keeps it in a field.
+                            Dim Text As Reflection.FieldInfo = d.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                            If Seen IsNot Nothing Then Seen.Add(If(Text Is Nothing, "", CStr(Text.GetValue(d)) & " ") & d.Text)
                             ClickButton(d, ButtonText)
                         End Sub)
     End Sub
