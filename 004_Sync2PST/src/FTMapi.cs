@@ -327,10 +327,10 @@ namespace Sync2PST
             {
                string tt = folders[i];
 
-               // Bug fix (%2F) and (%25).
-               tt = tt.Replace("%25", "%");
+               // Bug fix (%2F) and (%25): %25 is undone last, so a name holding "%2F" keeps it.
                tt = tt.Replace("%2F", "/");
                tt = tt.Replace("%5C", "\\");
+               tt = tt.Replace("%25", "%");
 
 
                destinationTmp = subFolderDestination.Folders[tt] as IRDOFolder;

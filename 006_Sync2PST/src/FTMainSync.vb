@@ -361,7 +361,7 @@ Public Class FTMainSync
                                                         CurrentStep = 290
                                                         If tempRowRight(i) = "" Then emptycheck = True
                                                         Exit Select
-                                                    Case "datetime"
+                                                    Case "date"
                                                         CurrentStep = 300
                                                         If tempRowRight(i) = #1/1/4501# Then emptycheck = True
                                                         Exit Select
@@ -383,7 +383,7 @@ Public Class FTMainSync
                                                         CurrentStep = 327
                                                         If tempRowLeft(i) = "" Then emptycheck = True
                                                         Exit Select
-                                                    Case "datetime"
+                                                    Case "date"
                                                         CurrentStep = 333
                                                         If tempRowLeft(i) = #1/1/4501# Then emptycheck = True
                                                         Exit Select

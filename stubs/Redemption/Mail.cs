@@ -14,6 +14,7 @@ namespace Redemption
       internal readonly MessageData Data;
       internal Dictionary<int, object> Props;
       internal List<Dictionary<int, object>> RecipientBags;
+      bool gone;
 
       internal RDOMail(MessageData data)
       {
@@ -127,14 +128,20 @@ namespace Redemption
          Data.Store.Save();
       }
 
-      /// <summary>0 removes the message; 1 moves it to Deleted Items (removes it if it is there or there is none).</summary>
+      /// <summary>
+      /// 0 removes the message; 1 moves it to Deleted Items (removes it if it is there or there is none),
+      /// where it gets a new EntryID, as a message moved in a PST file does. This object is then gone.
+      /// </summary>
       public void Delete(int DeleteFlags = 0)
       {
+         if (gone) throw MapiError.NotFoundError("the message was deleted");
+         gone = true;
          var deleted = Data.Store.AllFolders().FirstOrDefault(f => f.DefaultKind == (int)rdoDefaultFolders.olFolderDeletedItems);
          Data.Parent.Messages.Remove(Data);
          if (DeleteFlags == 1 && deleted != null && deleted != Data.Parent)
          {
             Data.Parent = deleted;
+            Data.Nid = Data.Store.NewNid();
             deleted.Messages.Add(Data);
          }
          Data.Store.Save();

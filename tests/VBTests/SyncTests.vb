@@ -83,38 +83,42 @@ Public Class SyncTests
         EditItem(P(0), "Inbox", "Plan", &H1000, "Left, older")
         EditItem(P(1), "Inbox", "Plan", &H1000, "Right, newer")
         Sync(0, P(0), P(1), {"Inbox|Inbox"})
-        Assert.Equal({"Right text"}, ItemProps(P(0), "Inbox", "Notes", &H1000))
-        Assert.Equal({"Right, newer"}, ItemProps(P(0), "Inbox", "Plan", &H1000))
+        Assert.Equal("Right text", ItemProp(P(0), "Inbox", "Notes", &H1000))
+        Assert.Equal("Right, newer", ItemProp(P(0), "Inbox", "Plan", &H1000))
 
         ' IfConflict 1: the item with the older modification time wins.
         SettingsFormSettings.Default.IfConflict = 1
         EditItem(P(0), "Inbox", "Plan", &H1000, "Left, older")
         EditItem(P(1), "Inbox", "Plan", &H1000, "Right, newer")
         Sync(0, P(0), P(1), {"Inbox|Inbox"})
-        Assert.Equal({"Left, older"}, ItemProps(P(1), "Inbox", "Plan", &H1000))
-        Assert.Equal({"Left, older"}, ItemProps(P(0), "Inbox", "Plan", &H1000))
+        Assert.Equal("Left, older", ItemProp(P(1), "Inbox", "Plan", &H1000))
+        Assert.Equal("Left, older", ItemProp(P(0), "Inbox", "Plan", &H1000))
     End Sub
 
     <Fact>
     Public Sub TwoWayDeletionsFollowAndSyncedDeletedItemsFoldersGetNoSecondCopy()
         Dim P() As String = NewPair({"Inbox"}, {"Inbox"})
-        AddItem(P(0), "Inbox", "Old offer")
-        AddItem(P(0), "Inbox", "Spam")
+        For Each S In {"Old offer", "Spam", "Twice"}
+            AddItem(P(0), "Inbox", S)
+        Next
         Sync(0, P(0), P(1), {"Inbox|Inbox"})
 
         ' Without the Deleted Items pair, the partner goes to its own Deleted Items folder.
         DeleteItem(P(1), "Inbox", "Old offer")
+        DeleteItem(P(0), "Inbox", "Twice")
+        DeleteItem(P(1), "Inbox", "Twice")
         Sync(0, P(0), P(1), {"Inbox|Inbox"})
         Assert.Equal({"Spam"}, ItemSubjects(P(0), "Inbox"))
-        Assert.Equal({"Old offer"}, ItemSubjects(P(0), "Deleted Items"))
+        Assert.Equal({"Old offer", "Twice"}, ItemSubjects(P(0), "Deleted Items"))
+        Assert.Equal({"Old offer", "Twice"}, ItemSubjects(P(1), "Deleted Items"))
 
         ' With it, the partner is removed for good and the deleted item reaches the other side once.
         DeleteItem(P(0), "Inbox", "Spam")
         Sync(0, P(0), P(1), {"Inbox|Inbox", "Deleted Items|Deleted Items"})
         Assert.Empty(ItemSubjects(P(1), "Inbox"))
-        Assert.Equal({"Old offer", "Spam"}, ItemSubjects(P(1), "Deleted Items"))
-        Assert.Equal({"Old offer", "Spam"}, ItemSubjects(P(0), "Deleted Items"))
-        Assert.Equal(2L, Query("SELECT COUNT(*) FROM tblItems")(0)(0))
+        Assert.Equal({"Old offer", "Spam", "Twice"}, ItemSubjects(P(1), "Deleted Items"))
+        Assert.Equal({"Old offer", "Spam", "Twice"}, ItemSubjects(P(0), "Deleted Items"))
+        Assert.Equal(3L, Query("SELECT COUNT(*) FROM tblItems")(0)(0))
     End Sub
 
     <Fact>
@@ -138,11 +142,12 @@ Public Class SyncTests
         SettingsTaskFilter.Default.SyncDoNotCompleted = True
         SettingsContactFilter.Default.SyncCatergoriesCheck = True
         SettingsContactFilter.Default.SyncCetegoriesString = New Specialized.StringCollection From {"Work"}
+        Dim Before As String = Environment.GetEnvironmentVariable(Redemption.RDOSession.ProfileVariable)
         Environment.SetEnvironmentVariable(Redemption.RDOSession.ProfileVariable, Profile)
         Try
             Sync(0, P(0), P(1), Folders.Select(Function(f) f.Split("|"c)(0) & "|" & f.Split("|"c)(0)).ToArray())
         Finally
-            Environment.SetEnvironmentVariable(Redemption.RDOSession.ProfileVariable, Nothing)
+            Environment.SetEnvironmentVariable(Redemption.RDOSession.ProfileVariable, Before)
         End Try
 
         Assert.Equal({"Recent"}, ItemSubjects(P(1), "Inbox"))
@@ -229,7 +234,7 @@ Public Class SyncTests
         Sync(1, P(0), P(1), {"Inbox|Inbox"})
 
         Assert.Equal({"Final", "Minutes"}, ItemSubjects(P(1), "Inbox"))
-        Assert.Equal({"Minutes"}, ItemProps(P(0), "Inbox", "Minutes", &H1000))
+        Assert.Equal("Minutes", ItemProp(P(0), "Inbox", "Minutes", &H1000))
     End Sub
 
     <Fact>
@@ -281,9 +286,9 @@ Public Class SyncTests
 
         Sync(2, P(0), P(1), {"Inbox|Inbox", "Calendar|Calendar"})
 
-        Assert.Equal({1}, ItemProps(P(0), "Inbox", "Invoice", Flags))
-        Assert.Equal({#3/5/2024 10:00:00 AM#}, ItemProps(P(0), "Calendar", "Review", "A:820D"))
-        Assert.Equal({"Agenda"}, ItemProps(P(1), "Inbox", "Agenda", &H1000))
+        Assert.Equal(1, ItemProp(P(0), "Inbox", "Invoice", Flags))
+        Assert.Equal(#3/5/2024 10:00:00 AM#, ItemProp(P(0), "Calendar", "Review", "A:820D"))
+        Assert.Equal("Agenda", ItemProp(P(1), "Inbox", "Agenda", &H1000))
     End Sub
 
     <Fact>
