@@ -19,45 +19,35 @@ Public Class JobTests
     <Fact>
     Public Sub OpensPstFilesFromTheButtonAndTheFileMenu()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain("", "")
-                          Try
-                              Assert.False(Main.ButtonSync.Enabled)
-                              ChooseFile(Left)
-                              Main.ButtonPST1.PerformClick()
-                              ChooseFile(Right)
-                              Main.OpenPST2RightSideToolStripMenuItem.PerformClick()
-                              Assert.Equal("left", Main.TreeViewFolders1.Nodes(0).Text)
-                              Assert.Equal("right", Main.TreeViewFolders2.Nodes(0).Text)
-                              Assert.Equal(Right, FTMainSettings.Default.PST2Path)
-                              Assert.True(Main.ButtonSync.Enabled)
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+        WithMain("", "", Sub(Main)
+            Assert.False(Main.ButtonSync.Enabled)
+            ChooseFile(Left)
+            Main.ButtonPST1.PerformClick()
+            ChooseFile(Right)
+            Main.OpenPST2RightSideToolStripMenuItem.PerformClick()
+            Assert.Equal("left", Main.TreeViewFolders1.Nodes(0).Text)
+            Assert.Equal("right", Main.TreeViewFolders2.Nodes(0).Text)
+            Assert.Equal(Right, FTMainSettings.Default.PST2Path)
+            Assert.True(Main.ButtonSync.Enabled)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub CreatesAMissingFileAfterTheQuestionAndRefusesTheSameFileOnBothSides()
         Dim Right As String = Pst("right"), Created As String = Path.Combine(Folder, "new.pst")
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain("", Right)
-                          Try
-                              Dim Seen As New List(Of String)
-                              ChooseFile(Created, Sub() Answer("Yes", Seen))
-                              Main.ButtonPST1.PerformClick()
-                              Assert.True(File.Exists(Created))
-                              Assert.Equal(Created, FTMainSettings.Default.PST1Path)
-                              Assert.Contains("Deleted Items", ChildNames(Main.TreeViewFolders1.Nodes(0)))
+        WithMain("", Right, Sub(Main)
+            Dim Seen As New List(Of String)
+            ChooseFile(Created, Sub() Answer("Yes", Seen))
+            Main.ButtonPST1.PerformClick()
+            Assert.True(File.Exists(Created))
+            Assert.Equal(Created, FTMainSettings.Default.PST1Path)
+            Assert.Contains("Deleted Items", ChildNames(Main.TreeViewFolders1.Nodes(0)))
 
-                              ChooseFile(Right, Sub() Answer("OK", Seen))
-                              Main.ButtonPST1.PerformClick()
-                              Assert.Equal(2, Seen.Count)
-                              Assert.Equal(Created, FTMainSettings.Default.PST1Path)
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+            ChooseFile(Right, Sub() Answer("OK", Seen))
+            Main.ButtonPST1.PerformClick()
+            Assert.Equal(2, Seen.Count)
+            Assert.Equal(Created, FTMainSettings.Default.PST1Path)
+        End Sub)
     End Sub
 
     <Fact>
@@ -66,37 +56,27 @@ Public Class JobTests
         Dim Creator As New RDOSession
         Creator.LogonPstStore(Locked, TxStoreKind.skPstUnicode, "locked", "secret")
         Creator.Logoff()
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain("", "")
-                          Try
-                              ChooseFile(Locked, Sub() WhenDialogShows(Sub(Logon)
-                                                                           AllControls(Logon).OfType(Of TextBox).First().Text = "secret"
-                                                                           AllControls(Logon).OfType(Of CheckBox).First().Checked = True
-                                                                           ClickButton(Logon, "OK")
-                                                                       End Sub))
-                              Main.ButtonPST2.PerformClick()
-                              Assert.Equal("locked", Main.TreeViewFolders2.Nodes(0).Text)
-                              Assert.Equal("secret", FTPasswordProvider.GetPassword(Locked))
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+        WithMain("", "", Sub(Main)
+            ChooseFile(Locked, Sub() WhenDialogShows(Sub(Logon)
+                                                         AllControls(Logon).OfType(Of TextBox).First().Text = "secret"
+                                                         AllControls(Logon).OfType(Of CheckBox).First().Checked = True
+                                                         ClickButton(Logon, "OK")
+                                                     End Sub))
+            Main.ButtonPST2.PerformClick()
+            Assert.Equal("locked", Main.TreeViewFolders2.Nodes(0).Text)
+            Assert.Equal("secret", FTPasswordProvider.GetPassword(Locked))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub CloseAllEmptiesBothSides()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain(Left, Right)
-                          Try
-                              Main.CloseAllPSTToolStripMenuItem.PerformClick()
-                              Assert.Equal(0, Main.TreeViewFolders1.Nodes.Count + Main.TreeViewFolders2.Nodes.Count)
-                              Assert.Equal("", FTMainSettings.Default.PST1Path)
-                              Assert.False(Main.ButtonSync.Enabled)
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+        WithMain(Left, Right, Sub(Main)
+            Main.CloseAllPSTToolStripMenuItem.PerformClick()
+            Assert.Equal(0, Main.TreeViewFolders1.Nodes.Count + Main.TreeViewFolders2.Nodes.Count)
+            Assert.Equal("", FTMainSettings.Default.PST1Path)
+            Assert.False(Main.ButtonSync.Enabled)
+        End Sub)
     End Sub
 
 #End Region
@@ -106,27 +86,22 @@ Public Class JobTests
     <Fact>
     Public Sub TickingAFolderTicksItsPairAndShowOnlyMarkedFoldersHidesTheRest()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain(Left, Right)
-                          Try
-                              Dim Inbox1 As TreeNode = Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox")
-                              Inbox1.Checked = True
-                              Dim Inbox2 As TreeNode = Main.TreeViewFolders2.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox")
-                              Assert.True(Inbox2.Checked)
+        WithMain(Left, Right, Sub(Main)
+            Dim Inbox1 As TreeNode = Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox")
+            Inbox1.Checked = True
+            Dim Inbox2 As TreeNode = Main.TreeViewFolders2.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox")
+            Assert.True(Inbox2.Checked)
 
-                              Main.ShowOnlyMarkedFoldersToolStripMenuItem.PerformClick()
-                              Assert.True(Main.CheckBoxMarked4Sync.Checked)
-                              Assert.Equal({"Inbox"}, ChildNames(Main.TreeViewFolders2.Nodes(0)))
-                              Main.ShowOnlyMarkedFoldersToolStripMenuItem.PerformClick()
-                              Assert.Equal(3, Main.TreeViewFolders2.Nodes(0).Nodes.Count)
-                              Assert.True(Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked)
+            Main.ShowOnlyMarkedFoldersToolStripMenuItem.PerformClick()
+            Assert.True(Main.CheckBoxMarked4Sync.Checked)
+            Assert.Equal({"Inbox"}, ChildNames(Main.TreeViewFolders2.Nodes(0)))
+            Main.ShowOnlyMarkedFoldersToolStripMenuItem.PerformClick()
+            Assert.Equal(3, Main.TreeViewFolders2.Nodes(0).Nodes.Count)
+            Assert.True(Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked)
 
-                              Main.TreeViewFolders1.Nodes(0).Checked = True
-                              Assert.True(Main.TreeViewFolders2.Nodes(0).Nodes.Cast(Of TreeNode).All(Function(n) n.Checked))
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+            Main.TreeViewFolders1.Nodes(0).Checked = True
+            Assert.True(Main.TreeViewFolders2.Nodes(0).Nodes.Cast(Of TreeNode).All(Function(n) n.Checked))
+        End Sub)
     End Sub
 
 #End Region
@@ -142,19 +117,14 @@ Public Class JobTests
         Dim Left As String = Pst("left"), Right As String = Pst("right")
         AddMail(Left, "Inbox", "from left")
         AddMail(Right, "Inbox", "from right")
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain(Left, Right)
-                          Try
-                              TickInbox(Main)
-                              SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
-                              Assert.Equal({"from left", "from right"}, Subjects(Right, "Inbox"))
-                              Assert.Equal({"from left", "from right"}, Subjects(Left, "Inbox"))
-                              Assert.StartsWith("Last synchronization: ", Main.LabelLastSync.Text)
-                              Assert.True(Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked)
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+        WithMain(Left, Right, Sub(Main)
+            TickInbox(Main)
+            SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
+            Assert.Equal({"from left", "from right"}, Subjects(Right, "Inbox"))
+            Assert.Equal({"from left", "from right"}, Subjects(Left, "Inbox"))
+            Assert.StartsWith("Last synchronization: ", Main.LabelLastSync.Text)
+            Assert.True(Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked)
+        End Sub)
     End Sub
 
     <Fact>
@@ -162,26 +132,21 @@ Public Class JobTests
         Dim Left As String = Pst("left"), Right As String = Pst("right")
         AddMail(Left, "Inbox", "left 1")
         AddMail(Right, "Inbox", "right 1")
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain(Left, Right)
-                          Try
-                              TickInbox(Main)
-                              SyncBy(Main, Sub() Main.RightSyncToolStripMenuItem.PerformClick())
-                              Assert.Equal({"left 1", "right 1"}, Subjects(Right, "Inbox"))
-                              Assert.Equal({"left 1"}, Subjects(Left, "Inbox"))
+        WithMain(Left, Right, Sub(Main)
+            TickInbox(Main)
+            SyncBy(Main, Sub() Main.RightSyncToolStripMenuItem.PerformClick())
+            Assert.Equal({"left 1", "right 1"}, Subjects(Right, "Inbox"))
+            Assert.Equal({"left 1"}, Subjects(Left, "Inbox"))
 
-                              SyncBy(Main, Sub() Main.ButtonLeftSync.PerformClick())
-                              Assert.Equal({"left 1", "right 1"}, Subjects(Left, "Inbox"))
+            SyncBy(Main, Sub() Main.ButtonLeftSync.PerformClick())
+            Assert.Equal({"left 1", "right 1"}, Subjects(Left, "Inbox"))
 
-                              AddMail(Right, "Inbox", "right 2")
-                              AddMail(Left, "Inbox", "left 2")
-                              SyncBy(Main, Sub() Main.StartSyncToolStripMenuItem.PerformClick())
-                              Assert.Contains("right 2", Subjects(Left, "Inbox"))
-                              Assert.DoesNotContain("left 2", Subjects(Right, "Inbox"))
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+            AddMail(Right, "Inbox", "right 2")
+            AddMail(Left, "Inbox", "left 2")
+            SyncBy(Main, Sub() Main.StartSyncToolStripMenuItem.PerformClick())
+            Assert.Contains("right 2", Subjects(Left, "Inbox"))
+            Assert.DoesNotContain("left 2", Subjects(Right, "Inbox"))
+        End Sub)
     End Sub
 
 #End Region
@@ -326,44 +291,34 @@ Public Class JobTests
 
     <Fact>
     Public Sub ClosingTheWindowKeepsItInTheTrayAndExitEndsIt()
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain("", "")
-                          Try
-                              Assert.NotNull(Main.NotifyIconTray.Icon)
-                              Main.Close()
-                              Assert.False(Main.IsDisposed)
-                              Assert.False(Main.Visible)
-                              ' The trial has ended, so the tray does not bring the window back.
-                              Main.OpenSync2PSTToolStripMenuItem.PerformClick()
-                              Main.HandleNextInstace()
-                              Assert.False(Main.Visible)
-                              Main.ExitToolStripMenuItem1.PerformClick()
-                              Assert.True(Main.IsDisposed)
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+        WithMain("", "", Sub(Main)
+            Assert.NotNull(Main.NotifyIconTray.Icon)
+            Main.Close()
+            Assert.False(Main.IsDisposed)
+            Assert.False(Main.Visible)
+            ' The trial has ended, so the tray does not bring the window back.
+            Main.OpenSync2PSTToolStripMenuItem.PerformClick()
+            Main.HandleNextInstace()
+            Assert.False(Main.Visible)
+            Main.ExitToolStripMenuItem1.PerformClick()
+            Assert.True(Main.IsDisposed)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub HelpReportActivateAndAboutGoThroughTheLicensingLibrary()
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain("", "")
-                          Dim Seen As New List(Of String)
-                          Try
-                              For Each Item As ToolStripMenuItem In {Main.HelpToolStripMenuItem1, Main.ReportAProblemToolStripMenuItem, Main.ActivateToolStripMenuItem, Main.AboutSync2PSTToolStripMenuItem}
-                                  Answer("OK", Seen)
-                                  Item.PerformClick()
-                              Next
-                              Assert.Contains("overview.htm", Seen(0))
-                              Assert.Contains("not sent", Seen(1))
-                              Assert.Contains("refused", Seen(2))
-                              Assert.Equal(ActivationStateEnum.TrialEnd, CType(FTMainVariables.ActivationState, ActivationStateEnum))
-                              Assert.Contains("Sync2PST", Seen(3))
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+        WithMain("", "", Sub(Main)
+            Dim Seen As New List(Of String)
+            For Each Item As ToolStripMenuItem In {Main.HelpToolStripMenuItem1, Main.ReportAProblemToolStripMenuItem, Main.ActivateToolStripMenuItem, Main.AboutSync2PSTToolStripMenuItem}
+                Answer("OK", Seen)
+                Item.PerformClick()
+            Next
+            Assert.Contains("overview.htm", Seen(0))
+            Assert.Contains("not sent", Seen(1))
+            Assert.Contains("refused", Seen(2))
+            Assert.Equal(ActivationStateEnum.TrialEnd, CType(FTMainVariables.ActivationState, ActivationStateEnum))
+            Assert.Contains("Sync2PST", Seen(3))
+        End Sub)
     End Sub
 
     <Fact>
@@ -371,39 +326,29 @@ Public Class JobTests
         Dim Left As String = MakePst(Path.Combine(Folder, "left.pst"), "A", "B", "C", "D")
         Dim Right As String = MakePst(Path.Combine(Folder, "right.pst"), "A", "B", "C", "D")
         AddMail(Left, "A", "not copied")
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain(Left, Right)
-                          Dim Seen As New List(Of String)
-                          Try
-                              Main.TreeViewFolders1.Nodes(0).Checked = True
-                              Answer("OK", Seen)
-                              SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
-                              WaitFor(Function() Seen.Count = 1)
-                              Assert.Contains("trial", Seen(0))
-                              Assert.Empty(Subjects(Right, "A"))
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+        WithMain(Left, Right, Sub(Main)
+            Dim Seen As New List(Of String)
+            Main.TreeViewFolders1.Nodes(0).Checked = True
+            Answer("OK", Seen)
+            SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
+            WaitFor(Function() Seen.Count = 1)
+            Assert.Contains("trial", Seen(0))
+            Assert.Empty(Subjects(Right, "A"))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub AFileThatCannotBeOpenedIsReportedAndLogged()
         Dim Broken As String = Path.Combine(Folder, "broken.pst")
         File.WriteAllText(Broken, "not a store")
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain("", "")
-                          Dim Seen As New List(Of String)
-                          Try
-                              ChooseFile(Broken, Sub() Answer("OK", Seen))
-                              Main.ButtonPST1.PerformClick()
-                              Assert.Contains(Broken, Seen.Single())
-                              Assert.Equal(0, Main.TreeViewFolders1.Nodes.Count)
-                              Assert.Contains("FormMain_OpenPST()", File.ReadAllText(FTMainVariables.oLib4Team.LogFile))
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+        WithMain("", "", Sub(Main)
+            Dim Seen As New List(Of String)
+            ChooseFile(Broken, Sub() Answer("OK", Seen))
+            Main.ButtonPST1.PerformClick()
+            Assert.Contains(Broken, Seen.Single())
+            Assert.Equal(0, Main.TreeViewFolders1.Nodes.Count)
+            Assert.Contains("FormMain_OpenPST()", File.ReadAllText(FTMainVariables.oLib4Team.LogFile))
+        End Sub)
     End Sub
 
 #End Region

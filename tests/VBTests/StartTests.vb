@@ -13,25 +13,20 @@ Public Class StartTests
         Dim Folder As String = TempFolder()
         Dim Left As String = MakePst(Path.Combine(Folder, "left.pst"), "Inbox", "Calendar|IPF.Appointment")
         Dim Right As String = MakePst(Path.Combine(Folder, "right.pst"), "Contacts|IPF.Contact")
-        RunOnUiThread(Sub()
-                          Dim Main As FormMain = ShowMain(Left, Right)
-                          Try
-                              Using Cnn = FTDbProvider.GetSQLConnection()
-                                  Cnn.Open()
-                                  Using Cmd = Cnn.CreateCommand()
-                                      Cmd.CommandText = "SELECT COUNT(*) FROM sqlite_master WHERE type = 'table' AND name IN ('tblSync', 'tblFolders', 'tblItems', 'tblStores')"
-                                      Assert.Equal(4L, CLng(Cmd.ExecuteScalar()))
-                                  End Using
-                              End Using
-                              Assert.Equal("Open PST 1...", Main.ButtonPST1.Text)
-                              Assert.Equal("Start Sync", Main.ButtonStopSync.Text)
-                              Assert.Equal({"Calendar", "Deleted Items", "Inbox"}, ChildNames(Main.TreeViewFolders1.Nodes(0)).OrderBy(Function(n) n).ToArray())
-                              Assert.Contains("Contacts", ChildNames(Main.TreeViewFolders2.Nodes(0)))
-                              Assert.True(Main.ButtonSync.Enabled)
-                          Finally
-                              Main.Dispose()
-                          End Try
-                      End Sub)
+        WithMain(Left, Right, Sub(Main)
+            Using Cnn = FTDbProvider.GetSQLConnection()
+                Cnn.Open()
+                Using Cmd = Cnn.CreateCommand()
+                    Cmd.CommandText = "SELECT COUNT(*) FROM sqlite_master WHERE type = 'table' AND name IN ('tblSync', 'tblFolders', 'tblItems', 'tblStores')"
+                    Assert.Equal(4L, CLng(Cmd.ExecuteScalar()))
+                End Using
+            End Using
+            Assert.Equal("Open PST 1...", Main.ButtonPST1.Text)
+            Assert.Equal("Start Sync", Main.ButtonStopSync.Text)
+            Assert.Equal({"Calendar", "Deleted Items", "Inbox"}, ChildNames(Main.TreeViewFolders1.Nodes(0)).OrderBy(Function(n) n).ToArray())
+            Assert.Contains("Contacts", ChildNames(Main.TreeViewFolders2.Nodes(0)))
+            Assert.True(Main.ButtonSync.Enabled)
+        End Sub)
     End Sub
 
     <Fact>

@@ -103,6 +103,18 @@ Public Module TestHelpers
         Return Main
     End Function
 
+    ''' <summary>Runs the steps on the main window shown on these PST files, then closes it.</summary>
+    Public Sub WithMain(ByVal Left As String, ByVal Right As String, ByVal Steps As Action(Of Sync2PST.FormMain))
+        RunOnUiThread(Sub()
+                          Dim Main As Sync2PST.FormMain = ShowMain(Left, Right)
+                          Try
+                              Steps(Main)
+                          Finally
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
     ''' <summary>Runs a sync command and waits until all its passes are done.</summary>
     Public Sub SyncBy(ByVal Main As Sync2PST.FormMain, ByVal Command As Action)
         Command()
