@@ -149,7 +149,26 @@ Public Class JobTests
         End Sub)
     End Sub
 
+    <Fact>
+    Public Sub StopEndsARunningSync()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        For i As Integer = 1 To 100
+            AddMail(Left, "Inbox", "mail " & i)
+        Next
+        WithMain(Left, Right, Sub(Main)
+            TickInbox(Main)
+            SyncBy(Main, Sub()
+                             Main.ButtonSync.PerformClick()
+                             Assert.Equal("Stop Sync", Main.ButtonStopSync.Text)
+                             Main.ButtonStopSync.PerformClick()
+                         End Sub)
+            Assert.True(Subjects(Right, "Inbox").Length < 100)
+            Assert.Equal("Start Sync", Main.ButtonStopSync.Text)
+            Assert.False(Main.LabelLastSync.Text.StartsWith("Last synchronization"))
+        End Sub)
+    End Sub
 #End Region
+
 
 #Region " Found Changes "
 
@@ -198,6 +217,36 @@ Public Class JobTests
                       End Sub)
     End Sub
 
+
+    <Fact>
+    Public Sub FoundChangesCanTurnTheDirectionOfAModifiedItem()
+        Dim Left As String = Pst("left"), Right As String = Pst("right")
+        AddMail(Left, "Inbox", "pair")
+        WithMain(Left, Right, Sub(Main)
+            TickInbox(Main)
+            SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
+            Dim Session As New RDOSession
+            Dim Mail As RDOMail = Session.LogonPstStore(Left).IPMRootFolder.Folders("Inbox").Items.Cast(Of RDOMail).Single()
+            Mail.Fields(&H360003) = 1
+            Mail.Save()
+            Session.Logoff()
+            SettingsFormSettings.Default.CheckShowChanges = False
+            WhenDialogShows(Sub(d)
+                                Dim Changes As FormChanges = CType(d, FormChanges)
+                                Raise(Changes.DataGridViewChanges, "OnCellContentClick", New DataGridViewCellEventArgs(6, RowOf(Changes, "pair").Index))
+                                Changes.ButtonApply.PerformClick()
+                            End Sub, AddressOf ChangesLoaded)
+            Try
+                SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
+            Finally
+                SettingsFormSettings.Default.CheckShowChanges = True
+            End Try
+            Session = New RDOSession
+            ' The right item won, so the left one is personal no more.
+            Assert.Equal(0, Session.LogonPstStore(Left).IPMRootFolder.Folders("Inbox").Items.Cast(Of RDOMail).Single().Sensitivity)
+            Session.Logoff()
+        End Sub)
+    End Sub
     <Fact>
     Public Sub CancellingFoundChangesAppliesNothingAndDoNotShowAgainIsSaved()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
