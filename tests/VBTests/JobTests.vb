@@ -167,8 +167,8 @@ Public Class JobTests
             Assert.False(Main.LabelLastSync.Text.StartsWith("Last synchronization"))
         End Sub)
     End Sub
-#End Region
 
+#End Region
 
 #Region " Found Changes "
 
