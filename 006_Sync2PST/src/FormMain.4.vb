@@ -479,8 +479,10 @@ Partial Public Class FormMain
                 ' Only the first argument is looked at, and the match ignores case.
                 If My.Application.CommandLineArgs(0).ToLower.Equals("/min") Then
                     NotifyIconTray.Visible = False
-                    Me.Close()
+                    ' The window waits in the tray (Shown hides it again after Load). Hidden after
+                    ' ShowInTaskbar changes, since that makes a new window under Mono.
                     Me.ShowInTaskbar = False
+                    Me.Hide()
                     ' A /min start never asks whether to open the default PST.
                     ShowOpenPSTWarning = False
 
@@ -490,8 +492,8 @@ Partial Public Class FormMain
                     Threading.Thread.Sleep(DelayTime * 60000)
                 ElseIf My.Application.CommandLineArgs(0).ToLower.Equals("/restart") Then
                     NotifyIconTray.Visible = False
-                    Me.Close()
                     Me.ShowInTaskbar = False
+                    Me.Hide()
                 End If
             End If
         Catch ex As Exception

@@ -283,7 +283,7 @@ Partial Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' A start with /min or /restart closed the window during Load; it stays in the tray.
+    ''' A start with /min or /restart hid the window during Load; it stays in the tray.
     ''' </summary>
     Private Sub FormMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         If Not Me.ShowInTaskbar Then Me.Hide()
