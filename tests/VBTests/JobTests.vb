@@ -87,9 +87,9 @@ Public Class JobTests
     Public Sub TickingAFolderTicksItsPairAndShowOnlyMarkedFoldersHidesTheRest()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
         WithMain(Left, Right, Sub(Main)
-            Dim Inbox1 As TreeNode = Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox")
+            Dim Inbox1 As TreeNode = Inbox(Main.TreeViewFolders1)
             Inbox1.Checked = True
-            Dim Inbox2 As TreeNode = Main.TreeViewFolders2.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox")
+            Dim Inbox2 As TreeNode = Inbox(Main.TreeViewFolders2)
             Assert.True(Inbox2.Checked)
 
             Main.ShowOnlyMarkedFoldersToolStripMenuItem.PerformClick()
@@ -97,7 +97,7 @@ Public Class JobTests
             Assert.Equal({"Inbox"}, ChildNames(Main.TreeViewFolders2.Nodes(0)))
             Main.ShowOnlyMarkedFoldersToolStripMenuItem.PerformClick()
             Assert.Equal(3, Main.TreeViewFolders2.Nodes(0).Nodes.Count)
-            Assert.True(Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked)
+            Assert.True(Inbox(Main.TreeViewFolders1).Checked)
 
             Main.TreeViewFolders1.Nodes(0).Checked = True
             Assert.True(Main.TreeViewFolders2.Nodes(0).Nodes.Cast(Of TreeNode).All(Function(n) n.Checked))
@@ -109,8 +109,12 @@ Public Class JobTests
 #Region " Synchronizing "
 
     Private Sub TickInbox(ByVal Main As FormMain)
-        Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked = True
+        Inbox(Main.TreeViewFolders1).Checked = True
     End Sub
+
+    Private Function Inbox(ByVal Tree As TreeView) As TreeNode
+        Return Tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox")
+    End Function
 
     <Fact>
     Public Sub SyncsBothWaysAndShowsTheLastSyncTime()
@@ -123,7 +127,7 @@ Public Class JobTests
             Assert.Equal({"from left", "from right"}, Subjects(Right, "Inbox"))
             Assert.Equal({"from left", "from right"}, Subjects(Left, "Inbox"))
             Assert.StartsWith("Last synchronization: ", Main.LabelLastSync.Text)
-            Assert.True(Main.TreeViewFolders1.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Inbox").Checked)
+            Assert.True(Inbox(Main.TreeViewFolders1).Checked)
         End Sub)
     End Sub
 
