@@ -2867,16 +2867,17 @@ Public Class FTMainSync
     End Function
 
     ''' <summary>
-    ''' Returns the entries of Categories that do not appear in CategoriesString. When ReturnEmpty
-    ''' is True, meaning category filtering is off, the result is an empty collection, never
-    ''' Nothing. After an error, whatever was collected so far is returned.
+    ''' Returns the entries of Categories that appear in CategoriesString, the unchecked ones that
+    ''' the filter excludes. When ReturnEmpty is True, meaning category filtering is off, the result
+    ''' is an empty collection, never Nothing. After an error, whatever was collected so far is
+    ''' returned.
     ''' </summary>
     Private Function ReverseCategories(ByRef Categories As Collection, ByRef CategoriesString As Object, ByVal ReturnEmpty As Boolean) As Specialized.StringCollection
         Dim Result As New Specialized.StringCollection()
         Try
             If Not ReturnEmpty Then
                 For Each category As String In Categories
-                    If Not CategoriesString.Contains(category) Then
+                    If CategoriesString.Contains(category) Then
                         Result.Add(category)
                     End If
                 Next

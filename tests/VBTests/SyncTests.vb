@@ -154,7 +154,7 @@ Public Class SyncTests
         Assert.Equal({"Old", "Private", "Recent"}, ItemSubjects(P(0), "Inbox"))
         Assert.Equal({"Private meeting"}, ItemSubjects(P(0), "Calendar"))
         Assert.Equal({"Open"}, ItemSubjects(P(1), "Tasks"))
-        Assert.Equal({"Anna"}, ItemSubjects(P(0), "Contacts"))
+        Assert.Equal({"Bob"}, ItemSubjects(P(0), "Contacts"))
     End Sub
 
     <Fact>
