@@ -153,6 +153,7 @@ Partial Class FormChanges
         Me.DataGridViewChanges.ColumnHeadersHeight = 25
         Me.DataGridViewChanges.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.DisableResizing
         Me.DataGridViewChanges.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewCheckBoxColumn1, Me.DataGridViewImageColumn1, Me.DataGridViewColumnFolder, Me.DataGridViewTextBoxColumn1, Me.DataGridViewPST1, Me.DataGridViewTextBoxColumn3, Me.DataGridViewImageColumn2, Me.DataGridViewPST2, Me.DataGridViewTextBoxColumn5})
+        Me.DataGridViewChanges.ContextMenuStrip = Me.ContextMenuStrip1
         Me.DataGridViewChanges.GridColor = System.Drawing.SystemColors.ControlLightLight
         Me.DataGridViewChanges.Location = New System.Drawing.Point(12, 82)
         Me.DataGridViewChanges.MultiSelect = False
