@@ -479,9 +479,9 @@ Partial Public Class FormMain
                 ' Only the first argument is looked at, and the match ignores case.
                 If My.Application.CommandLineArgs(0).ToLower.Equals("/min") Then
                     NotifyIconTray.Visible = False
-                    ' The window waits in the tray (Shown hides it again after Load). Hidden after
-                    ' ShowInTaskbar changes, since that makes a new window under Mono.
-                    Me.ShowInTaskbar = False
+                    ' The window waits in the tray: Shown hides it after Load. ShowInTaskbar stays,
+                    ' since under Mono a change makes a new window, which runs Load again.
+                    StartInTray = True
                     Me.Hide()
                     ' A /min start never asks whether to open the default PST.
                     ShowOpenPSTWarning = False
@@ -492,7 +492,7 @@ Partial Public Class FormMain
                     Threading.Thread.Sleep(DelayTime * 60000)
                 ElseIf My.Application.CommandLineArgs(0).ToLower.Equals("/restart") Then
                     NotifyIconTray.Visible = False
-                    Me.ShowInTaskbar = False
+                    StartInTray = True
                     Me.Hide()
                 End If
             End If

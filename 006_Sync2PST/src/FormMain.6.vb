@@ -283,10 +283,16 @@ Partial Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' A start with /min or /restart hid the window during Load; it stays in the tray.
+    ''' Set by CheckParametres for a start with /min or /restart.
+    ''' </summary>
+    Private StartInTray As Boolean = False
+
+    ''' <summary>
+    ''' A start with /min or /restart stays in the tray. The window is hidden once Shown has
+    ''' returned: hidden inside it, it is still mapped by a window manager and stays on screen.
     ''' </summary>
     Private Sub FormMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        If Not Me.ShowInTaskbar Then Me.Hide()
+        If StartInTray Then Me.BeginInvoke(New MethodInvoker(AddressOf Me.Hide))
     End Sub
 
     ''' <summary>

@@ -30,6 +30,30 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub RestartLoadsOnceAndWaitsHiddenInTheTray()
+        Dim Folder As String = TempFolder()
+        Dim Left As String = MakePst(Path.Combine(Folder, "left.pst"), "Inbox")
+        Dim Right As String = MakePst(Path.Combine(Folder, "right.pst"), "Inbox")
+        ' My.Application is one per thread: the window thread's gets the argument.
+        Dim CommandLine = GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        RunOnUiThread(Sub()
+                          CommandLine.SetValue(Sync2PST.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)({"/restart"}))
+                          Dim Loads As Integer = 0
+                          AddHandler Sync2PST.My.MyProject.Forms.FormMain.Load, Sub() Loads += 1
+                          Dim Main As FormMain = ShowMain(Left, Right)
+                          Try
+                              WaitFor(Function() Not Main.Visible)
+                              Assert.Equal(1, Loads)
+                              Assert.True(Main.NotifyIconTray.Visible)
+                              Assert.Equal(2, Main.TreeViewFolders2.Nodes(0).Nodes.Count)
+                          Finally
+                              CommandLine.SetValue(Sync2PST.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)({}))
+                              Main.Dispose()
+                          End Try
+                      End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LanguageLookupIgnoresCaseTurnsBackslashNIntoLineBreakAndGivesEmptyForMissingKey()
         Dim Ini As String = Path.Combine(Path.GetDirectoryName(GetType(FormMain).Assembly.Location), "English.ini")
         Dim Original As String = File.ReadAllText(Ini)
