@@ -59,10 +59,9 @@ Public Enum ActivationStateEnum
 End Enum
 
 ''' <summary>
-''' The hives FTMainVariables.ReadRegistryValue knows: 1 is HKEY_CURRENT_USER, any other value
-''' HKEY_LOCAL_MACHINE.
+''' The hive FTMainVariables.ReadRegistryValue reads: 1 is HKEY_CURRENT_USER (any other value
+''' reads HKEY_LOCAL_MACHINE).
 ''' </summary>
 Public Enum RegKeys
-    HKEY_LOCAL_MACHINE = 0
     HKEY_CURRENT_USER = 1
 End Enum

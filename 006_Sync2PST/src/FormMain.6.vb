@@ -184,7 +184,7 @@ Partial Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' Run when the trial ends: the program starts again with "/restart".
+    ''' Run when the trial ends: the program starts again with the arguments it was started with.
     ''' </summary>
     Private Sub ApplicationRestart()
         NotifyIconTray.Visible = False

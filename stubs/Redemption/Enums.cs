@@ -8,44 +8,31 @@ namespace Redemption
 {
    public enum rdoItemType
    {
-      olMailItem = 0, olAppointmentItem = 1, olContactItem = 2, olTaskItem = 3,
-      olJournalItem = 4, olNoteItem = 5, olPostItem = 6, olDistributionListItem = 7
+      olMailItem = 0, olAppointmentItem = 1, olContactItem = 2, olTaskItem = 3, olJournalItem = 4
    }
 
    public enum rdoDefaultFolders
    {
       olFolderDeletedItems = 3, olFolderOutbox = 4, olFolderSentMail = 5, olFolderInbox = 6,
-      olFolderCalendar = 9, olFolderContacts = 10, olFolderJournal = 11, olFolderNotes = 12,
-      olFolderTasks = 13, olFolderDrafts = 16, olFolderJunk = 23
+      olFolderCalendar = 9, olFolderContacts = 10, olFolderDrafts = 16, olFolderJunk = 23
    }
 
-   public enum TxStoreKind { skUnknown = 0, skPstAnsi = 1, skPstUnicode = 2 }
+   public enum TxStoreKind { skPstUnicode = 2 }
 
-   public enum RestrictionKind
-   {
-      RES_AND = 0, RES_OR = 1, RES_NOT = 2, RES_CONTENT = 3, RES_PROPERTY = 4, RES_COMPAREPROPS = 5,
-      RES_BITMASK = 6, RES_SIZE = 7, RES_EXIST = 8, RES_SUBRESTRICTION = 9, RES_COMMENT = 10
-   }
+   public enum RestrictionKind { RES_AND = 0, RES_NOT = 2, RES_CONTENT = 3, RES_PROPERTY = 4 }
 
-   public enum PropsRelop { RELOP_LT = 0, RELOP_LE = 1, RELOP_GT = 2, RELOP_GE = 3, RELOP_EQ = 4, RELOP_NE = 5, RELOP_RE = 6 }
+   public enum PropsRelop { RELOP_GE = 3, RELOP_NE = 5 }
 
-   public enum ContentFuzzyLevel
-   {
-      FL_FULLSTRING = 0, FL_SUBSTRING = 1, FL_PREFIX = 2,
-      FL_IGNORECASE = 0x10000, FL_IGNORENONSPACE = 0x20000, FL_LOOSE = 0x40000
-   }
+   public enum ContentFuzzyLevel { FL_IGNORECASE = 0x10000 }
 
    /// <summary>Property tags (any Int32 tag may be cast to this type).</summary>
    public enum MAPITags
    {
-      PR_MESSAGE_CLASS = 0x001A001E,
       PR_SENSITIVITY = 0x00360003,
       PR_SUBJECT = 0x0037001E,
       PR_MESSAGE_FLAGS = 0x0E070003,
       PR_ENTRYID = 0x0FFF0102,
-      PR_DISPLAY_NAME = 0x3001001E,
-      PR_LAST_MODIFICATION_TIME = 0x30080040,
-      PR_COMPANY_NAME_W = 0x3A16001F
+      PR_LAST_MODIFICATION_TIME = 0x30080040
    }
 
    /// <summary>Property IDs (upper 16 bits of a tag) the stand-in computes or sets itself.</summary>

@@ -203,11 +203,7 @@ namespace Redemption
          if (c == null) return false;
          switch (relop)
          {
-            case PropsRelop.RELOP_LT: return c < 0;
-            case PropsRelop.RELOP_LE: return c <= 0;
-            case PropsRelop.RELOP_GT: return c > 0;
             case PropsRelop.RELOP_GE: return c >= 0;
-            case PropsRelop.RELOP_EQ: return c == 0;
             case PropsRelop.RELOP_NE: return c != 0;
             default: return false;
          }
@@ -238,15 +234,7 @@ namespace Redemption
          string wanted = lpProp.ToString();
          var how = ((int)ulFuzzyLevel & (int)ContentFuzzyLevel.FL_IGNORECASE) != 0 ? StringComparison.OrdinalIgnoreCase : StringComparison.Ordinal;
          var values = v as object[] ?? new[] { v };
-         return values.Select(x => Convert.ToString(x)).Any(s =>
-         {
-            switch ((int)ulFuzzyLevel & 0xFFFF)
-            {
-               case 1: return s.IndexOf(wanted, how) >= 0;
-               case 2: return s.StartsWith(wanted, how);
-               default: return string.Equals(s, wanted, how);
-            }
-         });
+         return values.Any(x => string.Equals(Convert.ToString(x), wanted, how));
       }
    }
 }

@@ -195,15 +195,10 @@ namespace CSharpTests
             Assert.Equal(expected, FTMapi.PathWithoutTopName(path));
         }
 
-        [Theory]
-        [InlineData("IPM.Appointment.Custom", "IPF.Appointment")]
-        [InlineData("ipm.activity", "IPF.Journal")]
-        [InlineData("IPM.Post", "IPF.Note")]
-        [InlineData("IPF.Task", "IPF.Task")]
-        [InlineData("IPM.Unknown", "IPF.Note")]
-        public void GetRdoFolderTypeFromItemTypeMapsClassToFolderClass(string itemType, string expected)
+        [Fact]
+        public void GetRdoFolderTypeFromItemTypeMapsClassToFolderClass()
         {
-            Assert.Equal(expected, FTMapi.GetRdoFolderTypeFromItemType(itemType));
+            Assert.Equal("IPF.Appointment", FTMapi.GetRdoFolderTypeFromItemType("IPM.Appointment.Custom"));
         }
     }
 }

@@ -119,13 +119,13 @@ Public Class JobTests
     <Fact>
     Public Sub SyncsBothWaysAndShowsTheLastSyncTime()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
-        AddMail(Left, "Inbox", "from left")
-        AddMail(Right, "Inbox", "from right")
+        AddItem(Left, "Inbox", "from left")
+        AddItem(Right, "Inbox", "from right")
         WithMain(Left, Right, Sub(Main)
             TickInbox(Main)
             SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
-            Assert.Equal({"from left", "from right"}, Subjects(Right, "Inbox"))
-            Assert.Equal({"from left", "from right"}, Subjects(Left, "Inbox"))
+            Assert.Equal({"from left", "from right"}, ItemSubjects(Right, "Inbox"))
+            Assert.Equal({"from left", "from right"}, ItemSubjects(Left, "Inbox"))
             Assert.StartsWith("Last synchronization: ", Main.LabelLastSync.Text)
             Assert.True(Inbox(Main.TreeViewFolders1).Checked)
         End Sub)
@@ -134,22 +134,22 @@ Public Class JobTests
     <Fact>
     Public Sub SyncsOneWayFromTheActionsMenuTheLeftButtonAndTheTrayMenu()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
-        AddMail(Left, "Inbox", "left 1")
-        AddMail(Right, "Inbox", "right 1")
+        AddItem(Left, "Inbox", "left 1")
+        AddItem(Right, "Inbox", "right 1")
         WithMain(Left, Right, Sub(Main)
             TickInbox(Main)
             SyncBy(Main, Sub() Main.RightSyncToolStripMenuItem.PerformClick())
-            Assert.Equal({"left 1", "right 1"}, Subjects(Right, "Inbox"))
-            Assert.Equal({"left 1"}, Subjects(Left, "Inbox"))
+            Assert.Equal({"left 1", "right 1"}, ItemSubjects(Right, "Inbox"))
+            Assert.Equal({"left 1"}, ItemSubjects(Left, "Inbox"))
 
             SyncBy(Main, Sub() Main.ButtonLeftSync.PerformClick())
-            Assert.Equal({"left 1", "right 1"}, Subjects(Left, "Inbox"))
+            Assert.Equal({"left 1", "right 1"}, ItemSubjects(Left, "Inbox"))
 
-            AddMail(Right, "Inbox", "right 2")
-            AddMail(Left, "Inbox", "left 2")
+            AddItem(Right, "Inbox", "right 2")
+            AddItem(Left, "Inbox", "left 2")
             SyncBy(Main, Sub() Main.StartSyncToolStripMenuItem.PerformClick())
-            Assert.Contains("right 2", Subjects(Left, "Inbox"))
-            Assert.DoesNotContain("left 2", Subjects(Right, "Inbox"))
+            Assert.Contains("right 2", ItemSubjects(Left, "Inbox"))
+            Assert.DoesNotContain("left 2", ItemSubjects(Right, "Inbox"))
         End Sub)
     End Sub
 
@@ -157,7 +157,7 @@ Public Class JobTests
     Public Sub StopEndsARunningSync()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
         For i As Integer = 1 To 100
-            AddMail(Left, "Inbox", "mail " & i)
+            AddItem(Left, "Inbox", "mail " & i)
         Next
         WithMain(Left, Right, Sub(Main)
             TickInbox(Main)
@@ -166,7 +166,7 @@ Public Class JobTests
                              Assert.Equal("Stop Sync", Main.ButtonStopSync.Text)
                              Main.ButtonStopSync.PerformClick()
                          End Sub)
-            Assert.True(Subjects(Right, "Inbox").Length < 100)
+            Assert.True(ItemSubjects(Right, "Inbox").Length < 100)
             Assert.Equal("Start Sync", Main.ButtonStopSync.Text)
             Assert.False(Main.LabelLastSync.Text.StartsWith("Last synchronization"))
         End Sub)
@@ -187,8 +187,8 @@ Public Class JobTests
     <Fact>
     Public Sub FoundChangesOpensAnItemAndAppliesOnlyTheTickedChanges()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
-        AddMail(Left, "Inbox", "keep")
-        AddMail(Right, "Inbox", "skip")
+        AddItem(Left, "Inbox", "keep")
+        AddItem(Right, "Inbox", "skip")
         RunOnUiThread(Sub()
                           SettingsFormSettings.Default.CheckShowChanges = False
                           Dim Main As FormMain = ShowMain(Left, Right)
@@ -212,8 +212,8 @@ Public Class JobTests
                                               End Sub, AddressOf ChangesLoaded)
                               SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
                               Assert.True(Opened)
-                              Assert.Equal({"keep", "skip"}, Subjects(Right, "Inbox"))
-                              Assert.Equal({"keep"}, Subjects(Left, "Inbox"))
+                              Assert.Equal({"keep", "skip"}, ItemSubjects(Right, "Inbox"))
+                              Assert.Equal({"keep"}, ItemSubjects(Left, "Inbox"))
                           Finally
                               SettingsFormSettings.Default.CheckShowChanges = True
                               Main.Dispose()
@@ -225,7 +225,7 @@ Public Class JobTests
     <Fact>
     Public Sub FoundChangesCanTurnTheDirectionOfAModifiedItem()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
-        AddMail(Left, "Inbox", "pair")
+        AddItem(Left, "Inbox", "pair")
         WithMain(Left, Right, Sub(Main)
             TickInbox(Main)
             SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
@@ -254,7 +254,7 @@ Public Class JobTests
     <Fact>
     Public Sub CancellingFoundChangesAppliesNothingAndDoNotShowAgainIsSaved()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
-        AddMail(Left, "Inbox", "new left")
+        AddItem(Left, "Inbox", "new left")
         RunOnUiThread(Sub()
                           SettingsFormSettings.Default.CheckShowChanges = False
                           Dim Main As FormMain = ShowMain(Left, Right)
@@ -266,7 +266,7 @@ Public Class JobTests
                                                   Changes.ButtonCancel.PerformClick()
                                               End Sub, AddressOf ChangesLoaded)
                               SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
-                              Assert.Empty(Subjects(Right, "Inbox"))
+                              Assert.Empty(ItemSubjects(Right, "Inbox"))
                               Assert.True(SettingsFormSettings.Default.CheckShowChanges)
                           Finally
                               SettingsFormSettings.Default.CheckShowChanges = True
@@ -316,7 +316,7 @@ Public Class JobTests
     <Fact>
     Public Sub TheTimerStartsAnHourlySync()
         Dim Left As String = Pst("left"), Right As String = Pst("right")
-        AddMail(Left, "Inbox", "scheduled")
+        AddItem(Left, "Inbox", "scheduled")
         RunOnUiThread(Sub()
                           Dim Main As FormMain = ShowMain(Left, Right)
                           Try
@@ -329,7 +329,7 @@ Public Class JobTests
                               SettingsFormSettings.Default.UpdateManually = True
                               Main.SetTimer()
                               WaitFor(Function() CInt(Main.ButtonStopSync.Tag) = 0)
-                              Assert.Equal({"scheduled"}, Subjects(Right, "Inbox"))
+                              Assert.Equal({"scheduled"}, ItemSubjects(Right, "Inbox"))
                           Finally
                               SettingsFormSettings.Default.UpdateManually = True
                               SettingsFormSettings.Default.UpdateHourly = False
@@ -378,7 +378,7 @@ Public Class JobTests
     Public Sub AfterTheTrialASyncOfMoreThanThreeFolderPairsIsRefused()
         Dim Left As String = MakePst(Path.Combine(Folder, "left.pst"), "A", "B", "C", "D")
         Dim Right As String = MakePst(Path.Combine(Folder, "right.pst"), "A", "B", "C", "D")
-        AddMail(Left, "A", "not copied")
+        AddItem(Left, "A", "not copied")
         WithMain(Left, Right, Sub(Main)
             Dim Seen As New List(Of String)
             Main.TreeViewFolders1.Nodes(0).Checked = True
@@ -386,7 +386,7 @@ Public Class JobTests
             SyncBy(Main, Sub() Main.ButtonSync.PerformClick())
             WaitFor(Function() Seen.Count = 1)
             Assert.Contains("trial", Seen(0))
-            Assert.Empty(Subjects(Right, "A"))
+            Assert.Empty(ItemSubjects(Right, "A"))
         End Sub)
     End Sub
 

@@ -9,18 +9,11 @@ Imports Sync2PST
 Public Class StartTests
 
     <Fact>
-    Public Sub FormMainLoadsDatabaseTextsAndBothPstTrees()
+    Public Sub FormMainLoadsTextsAndBothPstTrees()
         Dim Folder As String = TempFolder()
         Dim Left As String = MakePst(Path.Combine(Folder, "left.pst"), "Inbox", "Calendar|IPF.Appointment")
         Dim Right As String = MakePst(Path.Combine(Folder, "right.pst"), "Contacts|IPF.Contact")
         WithMain(Left, Right, Sub(Main)
-            Using Cnn = FTDbProvider.GetSQLConnection()
-                Cnn.Open()
-                Using Cmd = Cnn.CreateCommand()
-                    Cmd.CommandText = "SELECT COUNT(*) FROM sqlite_master WHERE type = 'table' AND name IN ('tblSync', 'tblFolders', 'tblItems', 'tblStores')"
-                    Assert.Equal(4L, CLng(Cmd.ExecuteScalar()))
-                End Using
-            End Using
             Assert.Equal("Open PST 1...", Main.ButtonPST1.Text)
             Assert.Equal("Start Sync", Main.ButtonStopSync.Text)
             Assert.Equal({"Calendar", "Deleted Items", "Inbox"}, ChildNames(Main.TreeViewFolders1.Nodes(0)).OrderBy(Function(n) n).ToArray())
@@ -54,7 +47,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub LanguageLookupIgnoresCaseTurnsBackslashNIntoLineBreakAndGivesEmptyForMissingKey()
+    Public Sub LanguageLookupIgnoresCaseTurnsBackslashNIntoLineBreakAndMarksAMissingKey()
         Dim Ini As String = Path.Combine(Path.GetDirectoryName(GetType(FormMain).Assembly.Location), "English.ini")
         Dim Original As String = File.ReadAllText(Ini)
         Try

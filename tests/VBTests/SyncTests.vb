@@ -17,19 +17,13 @@ Public Class SyncTests
 
 #Region "Two-way"
 
-    <Fact>
-    Public Sub TwoWayCopiesNewItemsOfEveryTypeWithTheirFields()
-        Dim Folders() As String = {"Inbox", "Calendar|IPF.Appointment", "Contacts|IPF.Contact", "Tasks|IPF.Task", "Journal|IPF.Journal", "Notes|IPF.StickyNote"}
+    ''' <summary>
+    ''' Each item (folder, subject, then property and value pairs) is new on the left in its own
+    ''' folder, and another one is new on the right; a two-way sync copies both with their fields.
+    ''' </summary>
+    Private Shared Sub AssertTwoWayCopiesNewItems(ByVal Folders() As String, ByVal Items()() As Object)
         Dim P() As String = NewPair(Folders, Folders)
-        Dim Items()() As Object = {
-            New Object() {"Inbox", "Report", Sender, "Anna", SentOn, #3/1/2024 9:30:00 AM#, Delivered, #3/1/2024 9:31:00 AM#, Keywords, New String() {"Work", "Home"}, Sensitivity, 1, Flags, 0},
-            New Object() {"Calendar", "Meeting", "A:820D", #3/4/2024 10:00:00 AM#, "A:820E", #3/4/2024 11:00:00 AM#, Keywords, New String() {"Work"}, Sensitivity, 2},
-            New Object() {"Contacts", "Bob Jones", &H3A16, "ACME", "C:8083", "bob@acme.example"},
-            New Object() {"Tasks", "Budget", "T:8105", #3/8/2024#, "T:8104", #3/1/2024#, "T:8101", 1, Sensitivity, 1},
-            New Object() {"Journal", "Call", "J:8706", #3/1/2024 2:00:00 PM#, "J:8708", #3/1/2024 2:10:00 PM#, "J:8700", "Phone call"},
-            New Object() {"Notes", "Milk", Keywords, New String() {"Home"}}}
         For Each Item In Items
-            ' Each kind is new on the left in its own folder, and another one is new on the right.
             AddItem(P(0), Item(0), Item(1), Item.Skip(2).ToArray())
             AddItem(P(1), Item(0), "Other " & Item(1), Item.Skip(2).ToArray())
         Next
@@ -44,6 +38,22 @@ Public Class SyncTests
             AssertProps(P(1), Item(0), Item(1), {Subject, Item(1)}.Concat(Item.Skip(2)).ToArray())
             AssertProps(P(0), Item(0), "Other " & Item(1), Item.Skip(2).ToArray())
         Next
+    End Sub
+
+    <Fact>
+    Public Sub TwoWayCopiesNewMailsAppointmentsAndContactsWithTheirFields()
+        AssertTwoWayCopiesNewItems({"Inbox", "Calendar|IPF.Appointment", "Contacts|IPF.Contact"}, {
+            New Object() {"Inbox", "Report", Sender, "Anna", SentOn, #3/1/2024 9:30:00 AM#, Delivered, #3/1/2024 9:31:00 AM#, Keywords, New String() {"Work", "Home"}, Sensitivity, 1, Flags, 0},
+            New Object() {"Calendar", "Meeting", "A:820D", #3/4/2024 10:00:00 AM#, "A:820E", #3/4/2024 11:00:00 AM#, Keywords, New String() {"Work"}, Sensitivity, 2},
+            New Object() {"Contacts", "Bob Jones", &H3A16, "ACME", "C:8083", "bob@acme.example"}})
+    End Sub
+
+    <Fact>
+    Public Sub TwoWayCopiesNewTasksJournalEntriesAndNotesWithTheirFields()
+        AssertTwoWayCopiesNewItems({"Tasks|IPF.Task", "Journal|IPF.Journal", "Notes|IPF.StickyNote"}, {
+            New Object() {"Tasks", "Budget", "T:8105", #3/8/2024#, "T:8104", #3/1/2024#, "T:8101", 1, Sensitivity, 1},
+            New Object() {"Journal", "Call", "J:8706", #3/1/2024 2:00:00 PM#, "J:8708", #3/1/2024 2:10:00 PM#, "J:8700", "Phone call"},
+            New Object() {"Notes", "Milk", Keywords, New String() {"Home"}}})
     End Sub
 
     <Fact>
@@ -122,37 +132,47 @@ Public Class SyncTests
     End Sub
 
     <Fact>
-    Public Sub TwoWayFiltersExcludePrivateOldCompletedAndExcludedCategoriesPerItemType()
-        Dim Folders() As String = {"Inbox", "Calendar|IPF.Appointment", "Tasks|IPF.Task", "Contacts|IPF.Contact"}
+    Public Sub TwoWayMailFilterExcludesPrivateAndOldMailsOnly()
+        Dim Folders() As String = {"Inbox", "Calendar|IPF.Appointment"}
+        Dim P() As String = NewPair(Folders, Folders)
+        AddItem(P(0), "Inbox", "Private", Delivered, Now.AddDays(-1), Sensitivity, 2)
+        AddItem(P(0), "Inbox", "Old", Delivered, Now.AddDays(-30))
+        AddItem(P(1), "Inbox", "Recent", Delivered, Now.AddDays(-1))
+        AddItem(P(1), "Calendar", "Private meeting", "A:820D", Now.AddDays(1), Sensitivity, 2)
+        SettingsEmailFilter.Default.SyncPrivate = False
+        SettingsEmailFilter.Default.SyncInLast = True
+
+        Sync(0, P(0), P(1), {"Inbox|Inbox", "Calendar|Calendar"})
+
+        Assert.Equal({"Recent"}, ItemSubjects(P(1), "Inbox"))
+        Assert.Equal({"Old", "Private", "Recent"}, ItemSubjects(P(0), "Inbox"))
+        Assert.Equal({"Private meeting"}, ItemSubjects(P(0), "Calendar"))
+    End Sub
+
+    <Fact>
+    Public Sub TwoWayTaskAndContactFiltersExcludeCompletedTasksAndUncheckedCategories()
+        Dim Folders() As String = {"Tasks|IPF.Task", "Contacts|IPF.Contact"}
         Dim P() As String = NewPair(Folders, Folders)
         ' The category list comes from the default profile's Calendar folder.
         Dim Profile As String = Path.Combine(Path.GetDirectoryName(P(0)), "profile.pst")
         Dim List As String = "<categories><category name=""Work""/><category name=""Home""/></categories>"
         File.WriteAllText(Profile, "<store><folder name=""Calendar"" class=""IPF.Appointment"" defaultFolder=""9""><message associated=""true""><prop tag=""001A001F"">IPM.Configuration.CategoryList</prop><prop tag=""7C080102"">" & BitConverter.ToString(Text.Encoding.UTF8.GetBytes(List)).Replace("-", "") & "</prop></message></folder></store>")
-        AddItem(P(0), "Inbox", "Private", Delivered, Now.AddDays(-1), Sensitivity, 2)
-        AddItem(P(0), "Inbox", "Old", Delivered, Now.AddDays(-30))
-        AddItem(P(1), "Inbox", "Recent", Delivered, Now.AddDays(-1))
-        AddItem(P(1), "Calendar", "Private meeting", "A:820D", Now.AddDays(1), Sensitivity, 2)
         AddItem(P(0), "Tasks", "Done", "T:8101", 2)
         AddItem(P(0), "Tasks", "Open", "T:8101", 1)
         AddItem(P(1), "Contacts", "Anna", Keywords, {"Work"})
         AddItem(P(1), "Contacts", "Bob", Keywords, {"Home"})
-        SettingsEmailFilter.Default.SyncPrivate = False
-        SettingsEmailFilter.Default.SyncInLast = True
         SettingsTaskFilter.Default.SyncDoNotCompleted = True
         SettingsContactFilter.Default.SyncCatergoriesCheck = True
+        ' The settings keep the categories left unchecked.
         SettingsContactFilter.Default.SyncCetegoriesString = New Specialized.StringCollection From {"Work"}
         Dim Before As String = Environment.GetEnvironmentVariable(Redemption.RDOSession.ProfileVariable)
         Environment.SetEnvironmentVariable(Redemption.RDOSession.ProfileVariable, Profile)
         Try
-            Sync(0, P(0), P(1), Folders.Select(Function(f) f.Split("|"c)(0) & "|" & f.Split("|"c)(0)).ToArray())
+            Sync(0, P(0), P(1), {"Tasks|Tasks", "Contacts|Contacts"})
         Finally
             Environment.SetEnvironmentVariable(Redemption.RDOSession.ProfileVariable, Before)
         End Try
 
-        Assert.Equal({"Recent"}, ItemSubjects(P(1), "Inbox"))
-        Assert.Equal({"Old", "Private", "Recent"}, ItemSubjects(P(0), "Inbox"))
-        Assert.Equal({"Private meeting"}, ItemSubjects(P(0), "Calendar"))
         Assert.Equal({"Open"}, ItemSubjects(P(1), "Tasks"))
         Assert.Equal({"Bob"}, ItemSubjects(P(0), "Contacts"))
     End Sub

@@ -69,23 +69,6 @@ Public Module TestHelpers
         Return FilePath
     End Function
 
-    ''' <summary>Adds a mail with that subject to the named top folder of a PST file.</summary>
-    Public Sub AddMail(ByVal FilePath As String, ByVal FolderName As String, ByVal Subject As String)
-        Dim Session As New RDOSession
-        Dim Mail As RDOMail = Session.LogonPstStore(FilePath).IPMRootFolder.Folders(FolderName).Items.Add("IPM.Note")
-        Mail.Fields(&H37001E) = Subject
-        Mail.Save()
-        Session.Logoff()
-    End Sub
-
-    ''' <summary>The subjects in the named top folder of a PST file, sorted.</summary>
-    Public Function Subjects(ByVal FilePath As String, ByVal FolderName As String) As String()
-        Dim Session As New RDOSession
-        Dim Result As String() = Session.LogonPstStore(FilePath).IPMRootFolder.Folders(FolderName).Items.Cast(Of RDOMail).Select(Function(m) m.Subject).OrderBy(Function(x) x).ToArray()
-        Session.Logoff()
-        Return Result
-    End Function
-
     Public Function ChildNames(ByVal Node As TreeNode) As String()
         Return Node.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
     End Function
