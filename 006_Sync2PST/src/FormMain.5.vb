@@ -56,7 +56,6 @@ Partial Public Class FormMain
                     Me.TopMost = False
                     Me.Show()
                     Me.WindowState = FormWindowState.Normal
-                    Me.ShowInTaskbar = True
                 End If
             End If
         Catch ex As Exception

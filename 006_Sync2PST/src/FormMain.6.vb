@@ -302,7 +302,6 @@ Partial Public Class FormMain
         Try
             If e.CloseReason = CloseReason.UserClosing AndAlso Not ExitRequested Then
                 e.Cancel = True
-                Me.ShowInTaskbar = False
                 Me.Hide()
                 Exit Sub
             End If

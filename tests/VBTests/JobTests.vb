@@ -346,9 +346,12 @@ Public Class JobTests
     Public Sub ClosingTheWindowKeepsItInTheTrayAndExitEndsIt()
         WithMain("", "", Sub(Main)
             Assert.NotNull(Main.NotifyIconTray.Icon)
+            Dim Loads As Integer = 0
+            AddHandler Main.Load, Sub() Loads += 1
             Main.Close()
             Assert.False(Main.IsDisposed)
             Assert.False(Main.Visible)
+            Assert.Equal(0, Loads)
             ' The trial has ended, so the tray does not bring the window back.
             Main.OpenSync2PSTToolStripMenuItem.PerformClick()
             Main.HandleNextInstace()
