@@ -187,7 +187,7 @@ namespace JaldaRel.Database
             }
             catch (Exception)
             {
-                //don't care.
+                throw;
             }
         }
 

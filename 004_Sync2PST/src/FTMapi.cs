@@ -352,7 +352,7 @@ namespace Sync2PST
                   }
                   else
                   {
-                     rdoFolderType = "IPM.Note";
+                     rdoFolderType = "IPF.Note";
                   }
                }
 

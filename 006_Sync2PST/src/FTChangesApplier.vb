@@ -438,11 +438,12 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                                     Catch ex As Exception
                                                                         ' Only HRESULT -2147221235 (MAPI_E_NOT_ENOUGH_DISK)
                                                                         ' becomes FTOutOfDiskSpaceException. Any other copy
-                                                                        ' failure is swallowed here, and the database row is
-                                                                        ' still added.
+                                                                        ' failure ends the method like the errors above, so
+                                                                        ' no row pairs the source with a broken copy.
                                                                         If Marshal.GetHRForException(ex) = -2147221235 Then
                                                                             Throw New FTOutOfDiskSpaceException(GetString("Errors", "NewItemCopyDiskSpace"), ex)
                                                                         End If
+                                                                        Throw New Exception("Error copying item: " & ex.Message)
                                                                     End Try
                                                                 Else
                                                                     Throw New Exception("tmpNewRdoItem Is Nothing 1")
@@ -573,6 +574,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                                         If Marshal.GetHRForException(ex) = -2147221235 Then
                                                                             Throw New FTOutOfDiskSpaceException(GetString("Errors", "NewItemCopyDiskSpace"), ex)
                                                                         End If
+                                                                        Throw New Exception("Error copying item: " & ex.Message)
                                                                     End Try
                                                                 Else
                                                                     Throw New Exception("tmpNewRdoItem Is Nothing 1")
@@ -727,8 +729,8 @@ Imports JaldaRel.Helpers.LanguageHelper
 
         Dim IsDestSyncFolderDeletedItems As Boolean = False
 
+        Dim loConstrainedExecutionRegionSQLConnection As SQLiteConnection = Nothing
         Try
-            Dim loConstrainedExecutionRegionSQLConnection As SQLiteConnection
             loConstrainedExecutionRegionSQLConnection = FTDbProvider.GetSQLConnection()
             With loConstrainedExecutionRegionSQLConnection
                 If (.State <> ConnectionState.Open) Then
@@ -814,6 +816,9 @@ Imports JaldaRel.Helpers.LanguageHelper
                                 ' another folder ID is not matched.
                                 .Parameters.AddWithValue("@EntryID", tmpFTDelItem.DeletedItemEntryID)
                                 .Parameters.AddWithValue("@FolderID", tmpFTDelItem.FolderID)
+                                tmpFTItemID = -1
+                                tmpFTItemEntryID = ""
+                                tmpRdoItem1 = Nothing
 200:                            objDB = .ExecuteReader()
 210:                            .Dispose()
                             End With
@@ -930,6 +935,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                 End If
             Catch
             End Try
+            If loConstrainedExecutionRegionSQLConnection IsNot Nothing Then loConstrainedExecutionRegionSQLConnection.Dispose()
 
             FTMainVariables.ReleaseComObject(tmpRdoFolder)
 
@@ -988,7 +994,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                             Try
                                 If tmpFTItem.Checked = True Then
                                     Dim tmpProgessUpdateMessage As String = ""
-                                    If Chose = 1 Then
+                                    If Chose = -1 Then
                                         If tmpRdoFolderEntryID.Equals(tmpFTItem.FolderLeftEntryID) = False Then
                                             tmpRdoFolder = StoreLeft.GetFolderFromID(tmpFTItem.FolderLeftEntryID)
                                             With tmpRdoFolder
@@ -1050,6 +1056,8 @@ Imports JaldaRel.Helpers.LanguageHelper
                                         End If
                                         .Parameters.AddWithValue("@EntryID", tmpFTItem.EntryID)
                                         .Parameters.AddWithValue("@FolderID", tmpFTItem.FolderID)
+                                        tmpFTItemID = -1
+                                        tmpFTItemEntryID = ""
                                         Using rd As SQLiteDataReader = cmd.ExecuteReader
                                             With rd
                                                 If rd.Read Then
@@ -1074,7 +1082,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                         End Try
                                         ' A missing partner is recreated in the cached Store1
                                         ' folder with the source's message class, so the copy
-                                        ' below refills it.
+                                        ' below refills it and the UPDATE stores its new ID.
                                         If tmpRdoItemRight Is Nothing = True AndAlso Not tmpRdoFolder Is Nothing And Not tmpRdoItemLeft Is Nothing Then
                                             tmpRdoItemRight = tmpRdoFolder.Items.Add("IPM.Note")
                                             tmpRdoItemRight.MessageClass = tmpRdoItemLeft.MessageClass
@@ -1134,6 +1142,8 @@ Imports JaldaRel.Helpers.LanguageHelper
                                             ' Single quotes are doubled because company names and
                                             ' subjects are pasted inside quoted SQL literals; it's
                                             ' becomes it''s.
+                                            tmpContactCompany1 = ""
+                                            tmpContactCompany2 = ""
                                             If tmpRdoItemLeft.MessageClass = "IPM.Contact" Then
                                                 If tmpRdoItemLeft.Fields(CType(974520351, MAPITags)) Is Nothing Then
                                                     tmpContactCompany1 = ""
@@ -1173,6 +1183,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                 ' 100-nanosecond intervals, so one second adds
                                                 ' 10000000.
                                                 tmpsSQLString = "UPDATE tblItems SET " & _
+                                                    "EntryID2 = @PartnerID, " & _
                                                     "LastModificationTime2 = " & tmpMAPIUtils.HrLocalToGMT(tmpRdoItemRight.LastModificationTime).ToFileTimeUtc() & ", " & _
                                                     "LastModificationTime1 = " & tmpMAPIUtils.HrLocalToGMT(tmpRdoItemLeft.LastModificationTime).ToFileTimeUtc() & ", " & _
                                                     "Subject1 = '" & tmpstrSubject1 & "', " & _
@@ -1184,6 +1195,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                             Else
 
                                                 tmpsSQLString = "UPDATE tblItems SET " & _
+                                                    "EntryID1 = @PartnerID, " & _
                                                     "LastModificationTime2 = " & tmpMAPIUtils.HrLocalToGMT(tmpRdoItemLeft.LastModificationTime).ToFileTimeUtc() & ", " & _
                                                     "LastModificationTime1 = " & tmpMAPIUtils.HrLocalToGMT(tmpRdoItemRight.LastModificationTime).ToFileTimeUtc() & ", " & _
                                                     "Subject1 = '" & tmpstrSubject2 & "', " & _
@@ -1194,6 +1206,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                     " WHERE ID = " & tmpFTItemID
                                             End If
                                             .Parameters.Clear()
+                                            .Parameters.AddWithValue("@PartnerID", tmpRdoItemRight.EntryID)
                                             .CommandText = tmpsSQLString
                                             .ExecuteNonQuery()
                                         End With
@@ -1205,6 +1218,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                 If CancellationPending = True Then Exit Sub
                                 ProgressPlus()
 
+                                LoopCount += 1
                                 If LoopCount >= tmpMaxCountOfItems Then
                                     LoopCount = 0
                                     CleanMemory()
@@ -1212,8 +1226,11 @@ Imports JaldaRel.Helpers.LanguageHelper
 
                             Catch ex As Exception
                                 ' Only the disk-full COM error escapes, as FTOutOfDiskSpaceException.
-                                ' Any other failure skips the entry, and ProgressPlus is not
-                                ' called for it.
+                                ' Any other failure is logged and skips the entry, and ProgressPlus
+                                ' is not called for it.
+                                If FTMainVariables.ErrLog Is Nothing = False Then
+                                    FTMainVariables.ErrLog.Log(Err, ex.Message, "FTChangesApplier_ProcessModifiedItems_For()", "")
+                                End If
                                 Dim tmpComException As COMException = TryCast(ex, COMException)
                                 If Not tmpComException Is Nothing Then
                                     If tmpComException.ErrorCode = -2147221235 Then
@@ -1223,6 +1240,8 @@ Imports JaldaRel.Helpers.LanguageHelper
                                 End If
                             Finally
                                 tmpRdoFolder = Nothing
+                                tmpRdoItemLeft = Nothing
+                                tmpRdoItemRight = Nothing
                             End Try
                             tmpFTItem = Nothing
                         Next

@@ -34,7 +34,7 @@ Module FTGetStrings
 90:
             End If
 
-100:        If FilePath = "English.ini" Then Throw New Exception("No language file found!")
+100:        If Not IO.File.Exists(FilePath) Then Throw New Exception("No language file found!")
 
             ' We call GetPrivateProfileString and use some error happens we will use simple value instead
 110:        Dim defaultValue As String = "<------->"

@@ -38,11 +38,10 @@ Public Class FTLinksManager
                 Exit Sub
             End If
             ' This assumes about 5 pixels per character. With a width of 200 and a 50-character
-            ' path, the label shows the first 34 characters plus "...". Below a width of 30 the
-            ' substring length is negative, the Catch absorbs the error, and the label keeps its
-            ' old text.
+            ' path, the label shows the first 34 characters plus "...". Below a width of 30 it
+            ' shows only "...".
             If Value.Length * 5 > TreeViewWidth Then
-                LinkText = Value.Substring(0, TreeViewWidth \ 5 - 6) & "..."
+                LinkText = Value.Substring(0, Math.Max(0, TreeViewWidth \ 5 - 6)) & "..."
             Else
                 LinkText = Value
             End If

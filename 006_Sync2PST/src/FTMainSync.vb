@@ -150,7 +150,8 @@ Public Class FTMainSync
                 CurrentStep = 100
                 ' FolderID is the tblFolders row for this pair within SyncID. Every tblItems
                 ' lookup below is scoped by it, so the delete search and the pair lookups depend
-                ' on this call running first. On failure UpdateTblFolder logs and returns 0.
+                ' on this call running first. On failure UpdateTblFolder logs and throws, so the
+                ' pair is skipped.
                 FolderID = UpdateTblFolder(RdoFolderLeft.EntryID, RdoFolderRight.EntryID, SyncID)
             Else
                 Throw New Exception("RdoFolderLeft Is Nothing or RdoFolderRight Is Nothing")
@@ -426,7 +427,7 @@ Public Class FTMainSync
                                                 ' flag word of 5 gives 0, and a flag word of 4 gives
                                                 ' 1. The filter dates go through HrLocalToGMT here,
                                                 ' while the modification times are passed as read.
-                                                IsNew = EqualsItems(RdoFolderLeft.FolderPath, RdoFolderLeft.DefaultItemType, SyncDirection, ctUtils.HrArrayToString(tempRowLeft(0)), NormalizeDate(tempRowLeft(1)), ctUtils.HrArrayToString(tempRowRight(0)), NormalizeDate(tempRowRight(1)), tempRowLeft(2), tempRowRight(2), FolderID, RdoFolderLeft.EntryID, RdoFolderRight.EntryID, SensitivityLeft, SensitivityRight, CategoriesLeft, CategoriesRight, CategoriesSettings, PrivateSync, CategoriesSync, CategoriesString, ifconflict, ctUtils.HrLocalToGMT(NormalizeDate(tempRowLeft(Columns.Length - 3))), ctUtils.HrLocalToGMT(NormalizeDate(tempRowRight(Columns.Length - 3))), tempRowLeft(Columns.Length - 4), CompanyNameLeft, CompanyNameRight, NormalizeMessageClass(tempRowLeft(Columns.Length - 2)), NormalizeMessageClass(tempRowLeft(Columns.Length - 2)), IIf((tempRowLeft(Columns.Length - 1) And 1) = 1, 0, 1), IIf((tempRowRight(Columns.Length - 1) And 1) = 1, 0, 1))
+                                                IsNew = EqualsItems(RdoFolderLeft.FolderPath, RdoFolderLeft.DefaultItemType, SyncDirection, ctUtils.HrArrayToString(tempRowLeft(0)), NormalizeDate(tempRowLeft(1)), ctUtils.HrArrayToString(tempRowRight(0)), NormalizeDate(tempRowRight(1)), tempRowLeft(2), tempRowRight(2), FolderID, RdoFolderLeft.EntryID, RdoFolderRight.EntryID, SensitivityLeft, SensitivityRight, CategoriesLeft, CategoriesRight, CategoriesSettings, PrivateSync, CategoriesSync, CategoriesString, ifconflict, ctUtils.HrLocalToGMT(NormalizeDate(tempRowLeft(Columns.Length - 3))), ctUtils.HrLocalToGMT(NormalizeDate(tempRowRight(Columns.Length - 3))), tempRowLeft(Columns.Length - 4), CompanyNameLeft, CompanyNameRight, NormalizeMessageClass(tempRowLeft(Columns.Length - 2)), NormalizeMessageClass(tempRowRight(Columns.Length - 2)), IIf((tempRowLeft(Columns.Length - 1) And 1) = 1, 0, 1), IIf((tempRowRight(Columns.Length - 1) And 1) = 1, 0, 1))
                                             Else
                                                 Throw New Exception("MAPIUtils Is Nothing")
                                             End If
@@ -852,7 +853,7 @@ Public Class FTMainSync
     ''' Active = 1; otherwise a new active row is inserted. The entry IDs are bound as parameters,
     ''' and SyncID is a Long, so concatenating it inserts only digits and a possible minus sign.
     ''' Each call opens and closes its own connection in Finally. On any failure the error is logged
-    ''' and the function returns 0.
+    ''' and rethrown as a general exception.
     ''' </summary>
     Public Function UpdateTblFolder(ByVal EntryIDLeft As String, ByVal EntryIDRight As String, ByVal SyncID As Long) As Long
         Dim tempReader As SQLite.SQLiteDataReader
@@ -949,6 +950,7 @@ Public Class FTMainSync
             If Not ErrLog Is Nothing Then
                 ErrLog.Log(Err, ex.Message, "ClassSync_UpdateTblFolder()")
             End If
+            Throw New Exception("Error have been already logged in ClassSync_UpdateTblFolder()")
         Finally
             If Not SQLConnection Is Nothing Then
                 If Not SQLConnection.State = ConnectionState.Closed Then SQLConnection.Close()
@@ -2070,7 +2072,7 @@ Public Class FTMainSync
                             CurrentStep = 610
                             .FolderRightEntryID = FolderRightEntryID
                             CurrentStep = 615
-                            .MessageClass = MessageClassLeft
+                            .MessageClass = MessageClassRight
                         End With
                     Else
                         Throw New Exception("tmpItem Is Nothing")

@@ -639,8 +639,11 @@ NextIteration:
     ''' </summary>
     Private Sub ResetSessions()
         Try
-            Me.ResetSession(tmpRdoSession1)
-            Me.ResetSession(tmpRdoSession2)
+            Try
+                Me.ResetSession(tmpRdoSession1)
+            Finally
+                Me.ResetSession(tmpRdoSession2)
+            End Try
         Catch ex As Exception
             If FTMainVariables.ErrLog IsNot Nothing Then FTMainVariables.ErrLog.Log( _
                 Err(), ex.Message, "FTOutlookSynchronizer_ResetSessions()")
@@ -824,6 +827,7 @@ NextIteration:
                 Try
                     ParentFolder = CType(ParentFolder.Parent, RDOFolder2)
                 Catch
+                    ParentFolder = Nothing
                 End Try
             End While
 

@@ -410,9 +410,9 @@ Partial Public Class FormChanges
                     "FormChanges_GetFolderPath()", "")
             Return ""
         End Try
-        FolderPath = FolderPath.Replace("%25", "%")
         FolderPath = FolderPath.Replace("%2F", "/")
         FolderPath = FolderPath.Replace("%5C", "\")
+        FolderPath = FolderPath.Replace("%25", "%")
         Return FolderPath
     End Function
     Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click

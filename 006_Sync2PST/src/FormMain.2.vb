@@ -427,10 +427,7 @@ Partial Public Class FormMain
             tmpRdoSession = New RDOSession
             Dim PSTExists As Boolean = File.Exists(FilePath)
             Try
-                Try
-                    tmpRdoStore = FTOutlookProvider.LogonPSTStore(tmpRdoSession, FilePath, Redemption.TxStoreKind.skPstUnicode, Nothing, Password, SavePassword, True, False, False)
-                Catch
-                End Try
+                tmpRdoStore = FTOutlookProvider.LogonPSTStore(tmpRdoSession, FilePath, Redemption.TxStoreKind.skPstUnicode, Nothing, Password, SavePassword, True, False, False)
 
                 TmpRdoStoreID = tmpRdoStore.EntryID
                 ' The password that opened the store belongs to this file.

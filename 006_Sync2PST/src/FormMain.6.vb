@@ -20,7 +20,7 @@ Partial Public Class FormMain
             ErrLog = New FTErrLogger
             ActivationState = oLib4Team.ActivationState
 
-            ' InitDB swallows its errors, so the connection is opened once here to prove it works.
+            ' InitDB throws when the tables cannot be made; the connection is opened once here too.
             FTDbProvider.InitDB(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "braveBex", ProductShortName, ProductShortName & ".db"))
             SQLConnection = FTDbProvider.GetSQLConnection()
             SQLConnection.Open()

@@ -75,10 +75,9 @@ Partial Public Class FormMain
         Try
             If m.Msg = WM_QUERYENDSESSION Or m.Msg = WM_ENDSESSION Then
 
-                ' The lParam text is compared with the integer flag as a number, so this matches
-                ' only when lParam is exactly ENDSESSION_CLOSEAPP; a value with further bits set
-                ' besides it does not exit here.
-                If m.LParam.ToString = ENDSESSION_CLOSEAPP Then
+                ' lParam is a set of flags, so ENDSESSION_CLOSEAPP counts with further bits set
+                ' besides it.
+                If (m.LParam.ToInt64 And ENDSESSION_CLOSEAPP) <> 0 Then
                     Application.Exit()
 
                 End If
@@ -88,7 +87,7 @@ Partial Public Class FormMain
             ' Application.Exit, so Windows still gets its default reply.
             MyBase.WndProc(m)
         Catch ex As Exception
-
+            If ErrLog IsNot Nothing Then ErrLog.Log(Err, ex.Message, "FormMain_WndProc()", "")
         End Try
 
 
@@ -149,7 +148,10 @@ Partial Public Class FormMain
 
             End If
 
+            ' Set during the walk too, whose DoEvents could let a second click start another.
+            SyncInProgress = True
 95:         SyncCollection()
+            SyncInProgress = False
             If FoldersToSync IsNot Nothing Then
 
 98:             If FoldersToSync.Count <= 0 Then
@@ -242,7 +244,7 @@ Partial Public Class FormMain
                     ' Each pair is stored as "<left name>%<right name>", with the TreeViewFolders1
                     ' node always on the left. The string is also the key, so a pair ticked in
                     ' both trees is added once.
-                    SequenceStr = myTreeView2.Nodes.Item(0).Name
+                    If myTreeView2.Nodes.Count > 0 Then SequenceStr = myTreeView2.Nodes.Item(0).Name
 130:                If myTreeView1.Name <> "TreeViewFolders1" Then
 140:                    FoldersToSyncStr = SequenceStr & "%" & Node.Name
                     Else

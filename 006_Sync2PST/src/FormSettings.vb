@@ -94,6 +94,7 @@ Public Class FormSettings
                     objKey.SetValue(rKey, sValue)
                 End If
             End If
+            If Not (objKey Is Nothing) Then objKey.Close()
         Catch ex As Exception
             If Not FTMainVariables.ErrLog Is Nothing Then FTMainVariables.ErrLog.Log(Err, ex.Message, "FormSettings_SetAutoRun()", "")
         End Try
@@ -219,7 +220,9 @@ Public Class FormSettings
                 ' The value is rebuilt exactly as SetAutoRun writes it and compared
                 ' case-insensitively. The "?" default can never match a quoted path, so a missing
                 ' value reads as not auto-run.
-                If CStr(objKey.GetValue(rKey, "?")).ToLower = sValue.ToLower Then
+                Dim Value As String = CStr(objKey.GetValue(rKey, "?"))
+                objKey.Close()
+                If Value.ToLower = sValue.ToLower Then
                     Return True
                 Else
                     Return False
@@ -307,7 +310,6 @@ Public Class FormSettings
                         Dim sdt As DateTime
                         sdt = DateTime.SpecifyKind(DateTimePickerTime1.Value, DateTimeKind.Local)
                         .Time1 = sdt
-                        If sdt.IsDaylightSavingTime() Then .Time1 = .Time1.AddHours(1)
                         sdt = DateTime.SpecifyKind(DateTimePickerTime2.Value, DateTimeKind.Local)
                         .Time2 = sdt
                         sdt = DateTime.SpecifyKind(DateTimePickerTime3.Value, DateTimeKind.Local)

@@ -13,6 +13,12 @@ Module ModuleCategories
 
 		Try
 			arrCategories = GetCategories()
+			' When no category can be read, the saved ones are listed, so OK keeps them.
+			If arrCategories.Count = 0 Then
+				For Each tmpCategory In Settings.SyncCetegoriesString
+					arrCategories.Add(tmpCategory)
+				Next
+			End If
 370:		ListBox.Items.Clear()
 
 			If Settings.SyncCetegoriesString.Count > 0 Then
@@ -87,6 +93,7 @@ Module ModuleCategories
 
 160:					m = m + 2
 170:				Loop Until m > UBound(registryCategory)
+					If tmpCategory <> "" Then tmp.Add(tmpCategory)
 				Else
 180:				tmp.Add(LanguageHelper.GetString("ModuleCategories","CollectionCategories1"))
 					tmp.Add(LanguageHelper.GetString("ModuleCategories","CollectionCategories2"))
@@ -192,14 +199,9 @@ Module ModuleCategories
 	' funkcja konwertująca binarne odczyty na tekst
 	Private Function Decode(ByVal arr) As String
 		Dim tmp As String = ""
-		Dim i As Long
 
-		' The string gets one character per byte, so 3 bytes give 3 characters.
-		tmp = New String(" "c, UBound(arr) + 1)
-
-		For i = 0 To UBound(arr)
-			Mid(tmp, i + 1, 1) = Chr(arr(i))
-		Next
+		' The list is UTF-8, so a letter of several bytes gives one character.
+		tmp = System.Text.Encoding.UTF8.GetString(arr)
 
 		Return tmp
 	End Function

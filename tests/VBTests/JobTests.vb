@@ -300,14 +300,19 @@ Public Class JobTests
                                                   Settings.TabControl1.SelectedIndex = 1
                                                   Settings.ButtonEmailFilters.PerformClick()
                                               End Sub)
+                              ' With no mail profile the categories cannot be read, and the saved ones stay.
+                              SettingsEmailFilter.Default.SyncCatergoriesCheck = True
+                              SettingsEmailFilter.Default.SyncCetegoriesString = New Specialized.StringCollection From {"Work"}
                               Main.ButtonSettings.PerformClick()
                               Assert.Contains("Synchronization_Schedule.htm", Seen.Single())
                               Assert.False(SettingsEmailFilter.Default.SyncPrivate)
+                              Assert.Equal({"Work"}, SettingsEmailFilter.Default.SyncCetegoriesString.Cast(Of String)())
                               Assert.True(Main.Timer1.Enabled)
                               Assert.Equal(5 * 60 * 1000, Main.Timer1.Interval)
                           Finally
                               SettingsFormSettings.Default.UpdateManually = True
                               SettingsEmailFilter.Default.SyncPrivate = True
+                              SettingsEmailFilter.Default.SyncCatergoriesCheck = False
                               Main.Dispose()
                           End Try
                       End Sub)
@@ -402,6 +407,8 @@ Public Class JobTests
             ChooseFile(Broken, Sub() Answer("OK", Seen))
             Main.ButtonPST1.PerformClick()
             Assert.Contains(Broken, Seen.Single())
+            ' The store's own error number is shown.
+            Assert.Contains(CStr(&H8004011B), Seen.Single())
             Assert.Equal(0, Main.TreeViewFolders1.Nodes.Count)
             Assert.Contains("FormMain_OpenPST()", File.ReadAllText(FTMainVariables.oLib4Team.LogFile))
         End Sub)

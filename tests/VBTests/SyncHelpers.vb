@@ -193,9 +193,10 @@ Public Module SyncHelpers
     ''' <summary>
     ''' A sync as FormMain starts it: the collections reset, the compare pass, then (when it asks
     ''' for it) the apply pass with ApplyAllChanges. Pairs are "left folder|right folder" paths
-    ''' ("/" the top folder, empty a folder still missing on that side).
+    ''' ("/" the top folder, empty a folder still missing on that side). BeforeApply runs between
+    ''' the passes, as a user's edits while Found Changes is open.
     ''' </summary>
-    Public Function Sync(ByVal Direction As Short, ByVal Left As String, ByVal Right As String, ByVal Pairs() As String, Optional ByVal Run As SyncRun = Nothing) As SyncRun
+    Public Function Sync(ByVal Direction As Short, ByVal Left As String, ByVal Right As String, ByVal Pairs() As String, Optional ByVal Run As SyncRun = Nothing, Optional ByVal BeforeApply As Action = Nothing) As SyncRun
         Run = If(Run, New SyncRun)
         Dim FoldersToSync As New Collection
         For Each Pair As String In Pairs
@@ -215,6 +216,7 @@ Public Module SyncHelpers
         If Run.Completed.Error Is Nothing AndAlso Not Run.Completed.Cancelled Then
             Assert.Equal(FTSyncParams.FTSyncAction.ApplyChanges, Run.Params.SyncAction)
             Run.Params.ApplyAllChanges = True
+            If BeforeApply IsNot Nothing Then BeforeApply()
             Run.Pass(Run.Params)
         End If
         Return Run

@@ -106,6 +106,31 @@ Public Class SyncTests
     End Sub
 
     <Fact>
+    Public Sub TwoWayModifiedItemsUpdateOnlyTheirOwnPartnersAndRows()
+        Dim Pairs() As String = {"Contacts|Contacts", "Inbox|Inbox"}
+        Dim P() As String = NewPair({"Contacts|IPF.Contact", "Inbox"}, {"Contacts|IPF.Contact", "Inbox"})
+        AddItem(P(0), "Contacts", "Anna", &H3A16, "ACME")
+        For Each S In {"A", "B", "C"}
+            AddItem(P(0), "Inbox", S)
+        Next
+        Sync(0, P(0), P(1), Pairs)
+        EditItem(P(0), "Contacts", "Anna", &H1000, "Anna edited")
+        For Each S In {"A", "B", "C"}
+            EditItem(P(0), "Inbox", S, &H1000, S & " edited")
+        Next
+
+        ' B's row and C's partner go while the changes wait: C's partner is made again.
+        Sync(0, P(0), P(1), Pairs, BeforeApply:=Sub()
+                                                     Query("DELETE FROM tblItems WHERE Subject1 = 'B'")
+                                                     DeleteItem(P(1), "Inbox", "C")
+                                                 End Sub)
+        Assert.Equal("A edited", ItemProp(P(1), "Inbox", "A", &H1000))
+        Assert.Equal({"A", "A", "", ""}, Query("SELECT Subject1, Subject2, CompanyName1, CompanyName2 FROM tblItems WHERE Subject1 = 'A'").Single())
+        Assert.Equal("C edited", ItemProp(P(1), "Inbox", "C", &H1000))
+        Assert.Equal(ItemID(P(1), "Inbox", "C"), Query("SELECT EntryID2 FROM tblItems WHERE Subject1 = 'C'").Single()(0))
+    End Sub
+
+    <Fact>
     Public Sub TwoWayDeletionsFollowAndSyncedDeletedItemsFoldersGetNoSecondCopy()
         Dim P() As String = NewPair({"Inbox"}, {"Inbox"})
         For Each S In {"Old offer", "Spam", "Twice"}
@@ -155,16 +180,16 @@ Public Class SyncTests
         Dim P() As String = NewPair(Folders, Folders)
         ' The category list comes from the default profile's Calendar folder.
         Dim Profile As String = Path.Combine(Path.GetDirectoryName(P(0)), "profile.pst")
-        Dim List As String = "<categories><category name=""Work""/><category name=""Home""/></categories>"
+        Dim List As String = "<categories><category name=""Work""/><category name=""Büro""/></categories>"
         File.WriteAllText(Profile, "<store><folder name=""Calendar"" class=""IPF.Appointment"" defaultFolder=""9""><message associated=""true""><prop tag=""001A001F"">IPM.Configuration.CategoryList</prop><prop tag=""7C080102"">" & BitConverter.ToString(Text.Encoding.UTF8.GetBytes(List)).Replace("-", "") & "</prop></message></folder></store>")
         AddItem(P(0), "Tasks", "Done", "T:8101", 2)
         AddItem(P(0), "Tasks", "Open", "T:8101", 1)
         AddItem(P(1), "Contacts", "Anna", Keywords, {"Work"})
-        AddItem(P(1), "Contacts", "Bob", Keywords, {"Home"})
+        AddItem(P(1), "Contacts", "Bob", Keywords, {"Büro"})
         SettingsTaskFilter.Default.SyncDoNotCompleted = True
         SettingsContactFilter.Default.SyncCatergoriesCheck = True
         ' The settings keep the categories left unchecked.
-        SettingsContactFilter.Default.SyncCetegoriesString = New Specialized.StringCollection From {"Work"}
+        SettingsContactFilter.Default.SyncCetegoriesString = New Specialized.StringCollection From {"Büro"}
         Dim Before As String = Environment.GetEnvironmentVariable(Redemption.RDOSession.ProfileVariable)
         Environment.SetEnvironmentVariable(Redemption.RDOSession.ProfileVariable, Profile)
         Try
@@ -174,7 +199,7 @@ Public Class SyncTests
         End Try
 
         Assert.Equal({"Open"}, ItemSubjects(P(1), "Tasks"))
-        Assert.Equal({"Bob"}, ItemSubjects(P(0), "Contacts"))
+        Assert.Equal({"Anna"}, ItemSubjects(P(0), "Contacts"))
     End Sub
 
     <Fact>

@@ -25,13 +25,13 @@ Public Class IndexingWorker
     'Thread sync
     Private _FinishedAdding As Boolean
     ''' <summary>
-    ''' True means no indexing run is active. IsRunning returns this value as it stands.
+    ''' True means no indexing run is active. IsRunning returns the opposite.
     ''' </summary>
     Private _m_workerCompletedIndexing As Boolean = True
 
     Public ReadOnly Property IsRunning() As Boolean
         Get
-            Return m_workerCompletedIndexing
+            Return Not m_workerCompletedIndexing
         End Get
     End Property
 
@@ -73,12 +73,14 @@ Public Class IndexingWorker
 
     ''' <summary>
     ''' Items added while a run is active are picked up by the running loop. Run starts a new run
-    ''' only when idle.
+    ''' only when idle, and that run goes on until the next WaitForFinish.
     ''' </summary>
     Public Sub AddToIndex(ByVal SyncDirection As Integer, ByRef LeftFolder As RDOFolder, ByRef RightFolder As RDOFolder, _
                           ByVal syncID As Integer, ByRef Categories As Collection)
         'Enqueue
-        queue.Enqueue(New IndexingItem(SyncDirection, LeftFolder, RightFolder, syncID, Categories))
+        SyncLock queue
+            queue.Enqueue(New IndexingItem(SyncDirection, LeftFolder, RightFolder, syncID, Categories))
+        End SyncLock
         'Start the thread!
         Run()
     End Sub
@@ -129,6 +131,8 @@ Public Class IndexingWorker
         If m_workerCompletedIndexing() AndAlso queue.Count > 0 And Not CancellationPending And Not worker.IsBusy Then
             Try
                 m_workerCompletedIndexing = False
+                FinishedAdding = False
+                resultException = Nothing
                 worker.RunWorkerAsync()
             Catch ex As Exception
                 m_workerCompletedIndexing = True
