@@ -1058,6 +1058,8 @@ Imports JaldaRel.Helpers.LanguageHelper
                                         .Parameters.AddWithValue("@FolderID", tmpFTItem.FolderID)
                                         tmpFTItemID = -1
                                         tmpFTItemEntryID = ""
+                                        tmpRdoItemLeft = Nothing
+                                        tmpRdoItemRight = Nothing
                                         Using rd As SQLiteDataReader = cmd.ExecuteReader
                                             With rd
                                                 If rd.Read Then
@@ -1240,8 +1242,6 @@ Imports JaldaRel.Helpers.LanguageHelper
                                 End If
                             Finally
                                 tmpRdoFolder = Nothing
-                                tmpRdoItemLeft = Nothing
-                                tmpRdoItemRight = Nothing
                             End Try
                             tmpFTItem = Nothing
                         Next
