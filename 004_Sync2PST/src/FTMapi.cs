@@ -39,7 +39,7 @@ namespace Sync2PST
          // The filter is cleared before the new AND root is set, so conditions from an earlier
          // folder never carry over. All conditions below are children of this AND: an item must
          // pass every one of them to stay in the table.
-         filter = tableFilter as TableFilter;
+         filter = tableFilter;
          filter.Clear();
          // create parent AND restriction
          andRestriction = filter.SetKind(RestrictionKind.RES_AND) as IRestrictionAnd;
@@ -132,8 +132,8 @@ namespace Sync2PST
 
            case rdoItemType.olJournalItem:
 
-              FTJournalFilter jur_filter = filterSettings as FTJournalFilter;
-              if (jur_filter.ExcludePrivate == true)
+              FTJournalFilter journal_filter = filterSettings as FTJournalFilter;
+              if (journal_filter.ExcludePrivate == true)
               {
                  IRestrictionProperty subAnd = andRestriction.Add(RestrictionKind.RES_PROPERTY) as IRestrictionProperty;
                  subAnd.relop = PropsRelop.RELOP_NE;
@@ -143,20 +143,20 @@ namespace Sync2PST
 
               }
 
-              if (jur_filter.ExcludeOldItems == true)
+              if (journal_filter.ExcludeOldItems == true)
               {
                  IRestrictionProperty subAnd = andRestriction.Add(RestrictionKind.RES_PROPERTY) as IRestrictionProperty;
                  subAnd.relop = PropsRelop.RELOP_GE;
                  subAnd.ulPropTag = GetProperty(folder, PSETID_Log, 0x8706, 0x40);
                  DateTime now = System.DateTime.Now;
-                 subAnd.lpProp = now.AddDays(-jur_filter.ExcludedOldItemsDaysCount);
+                 subAnd.lpProp = now.AddDays(-journal_filter.ExcludedOldItemsDaysCount);
                  FilterApplied = true;
               }
 
 
-              if (jur_filter.SyncCategories == true && jur_filter.SyncedCategories.Count > 0)
+              if (journal_filter.SyncCategories == true && journal_filter.SyncedCategories.Count > 0)
               {
-                 foreach (string Keyword in jur_filter.SyncedCategories)
+                 foreach (string Keyword in journal_filter.SyncedCategories)
                  {
                     IRestrictionContent subAndNot = ((andRestriction.Add(RestrictionKind.RES_NOT) as IRestrictionNot)).SetKind(RestrictionKind.RES_CONTENT) as IRestrictionContent;
                     subAndNot.ulFuzzyLevel = ContentFuzzyLevel.FL_IGNORECASE;
@@ -173,8 +173,8 @@ namespace Sync2PST
 
            case rdoItemType.olMailItem:
 
-              FTMailsFilter maisl_filter = filterSettings as FTMailsFilter;
-              if (maisl_filter.ExcludePrivate == true)
+              FTMailsFilter mails_filter = filterSettings as FTMailsFilter;
+              if (mails_filter.ExcludePrivate == true)
               {
                  IRestrictionProperty subAnd = andRestriction.Add(RestrictionKind.RES_PROPERTY) as IRestrictionProperty;
                  subAnd.relop = PropsRelop.RELOP_NE;
@@ -183,20 +183,20 @@ namespace Sync2PST
                  FilterApplied = true;
               }
 
-              if (maisl_filter.ExcludeOldItems == true)
+              if (mails_filter.ExcludeOldItems == true)
               {
                  IRestrictionProperty subAnd = andRestriction.Add(RestrictionKind.RES_PROPERTY) as IRestrictionProperty;
                  subAnd.relop = PropsRelop.RELOP_GE;
                  subAnd.ulPropTag = PR_MESSAGE_DELIVERY_TIME_TAG;
                  DateTime now = System.DateTime.Now;
-                 subAnd.lpProp = now.AddDays(-maisl_filter.ExcludedOldItemsDaysCount);
+                 subAnd.lpProp = now.AddDays(-mails_filter.ExcludedOldItemsDaysCount);
                  FilterApplied = true;
               }
 
 
-              if (maisl_filter.SyncCategories == true && maisl_filter.SyncedCategories.Count > 0)
+              if (mails_filter.SyncCategories == true && mails_filter.SyncedCategories.Count > 0)
               {
-                 foreach (string Keyword in maisl_filter.SyncedCategories)
+                 foreach (string Keyword in mails_filter.SyncedCategories)
                  {
                     IRestrictionContent subAndNot = ((andRestriction.Add(RestrictionKind.RES_NOT) as IRestrictionNot)).SetKind(RestrictionKind.RES_CONTENT) as IRestrictionContent;
                     subAndNot.ulFuzzyLevel = ContentFuzzyLevel.FL_IGNORECASE;
@@ -358,24 +358,14 @@ namespace Sync2PST
 
                try
                {
-                  for(int j=0; j<1; j++)
+                  // An existing destination folder is reused and never recreated, so a
+                  // repeated call for the same path returns the same folder.
+                  if (destinationTmp == null)
                   {
-                     try
-                     {
-                        // An existing destination folder is reused and never recreated, so a
-                        // repeated call for the same path returns the same folder.
-                        if (destinationTmp == null)
-                        {
-                           // If Add fails, the error is swallowed and destinationTmp stays null.
-                           // The next level then throws, and the outer catch returns null.
-                           destinationTmp = subFolderDestination.Folders.Add(tt, rdoFolderType) as IRDOFolder;
-                        }
-                     }
-                     catch
-                     { }
-
+                     // If Add fails, the error is swallowed and destinationTmp stays null.
+                     // The next level then throws, and the outer catch returns null.
+                     destinationTmp = subFolderDestination.Folders.Add(tt, rdoFolderType) as IRDOFolder;
                   }
-
                }
                catch
                { }
