@@ -440,7 +440,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                                         ' becomes FTOutOfDiskSpaceException. Any other copy
                                                                         ' failure ends the method like the errors above, so
                                                                         ' no row pairs the source with a broken copy.
-                                                                        If Marshal.GetHRForException(ex) = -2147221235 Then
+                                                                        If Marshal.GetHRForException(ex) = MAPI_E_NOT_ENOUGH_DISK Then
                                                                             Throw New FTOutOfDiskSpaceException(GetString("Errors", "NewItemCopyDiskSpace"), ex)
                                                                         End If
                                                                         Throw New Exception("Error copying item: " & ex.Message)
@@ -571,7 +571,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                                             .Save()
                                                                         End With
                                                                     Catch ex As Exception
-                                                                        If Marshal.GetHRForException(ex) = -2147221235 Then
+                                                                        If Marshal.GetHRForException(ex) = MAPI_E_NOT_ENOUGH_DISK Then
                                                                             Throw New FTOutOfDiskSpaceException(GetString("Errors", "NewItemCopyDiskSpace"), ex)
                                                                         End If
                                                                         Throw New Exception("Error copying item: " & ex.Message)
@@ -912,7 +912,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                     ' other error only skips this entry.
                     Dim tmpComException As COMException = TryCast(ex, COMException)
                     If Not tmpComException Is Nothing Then
-                        If tmpComException.ErrorCode = -2147221235 Then
+                        If tmpComException.ErrorCode = MAPI_E_NOT_ENOUGH_DISK Then
                             'MAPI_E_NOT_ENOUGH_DISK
                             Throw New FTOutOfDiskSpaceException(ex.Message, ex)
                         End If
@@ -1110,7 +1110,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                     .UnRead = tmpRdoItemRight.UnRead
                                                     .Save()
                                                     Dim tmpImportance As Int64 = .Sensitivity
-                                                    If tmpRdoFolderDefaultItemType = 3 Then
+                                                    If tmpRdoFolderDefaultItemType = FTItemType.Task Then
                                                         Dim tmpStatus As Int32 = CInt(CObj(tmpRdoItemLeft).Status)
                                                     End If
                                                     Dim tmpLastModificationTime As Date = .LastModificationTime
@@ -1126,7 +1126,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                     .UnRead = tmpRdoItemLeft.UnRead
                                                     .Save()
                                                     Dim tmpImportance As Int64 = .Sensitivity
-                                                    If tmpRdoFolderDefaultItemType = 3 Then
+                                                    If tmpRdoFolderDefaultItemType = FTItemType.Task Then
 344:                                                    Dim tmpStatus As Int32 = CInt(CObj(tmpRdoItemRight).Status)
                                                     End If
                                                     Dim tmpLastModificationTime As Date = .LastModificationTime
@@ -1235,7 +1235,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                 End If
                                 Dim tmpComException As COMException = TryCast(ex, COMException)
                                 If Not tmpComException Is Nothing Then
-                                    If tmpComException.ErrorCode = -2147221235 Then
+                                    If tmpComException.ErrorCode = MAPI_E_NOT_ENOUGH_DISK Then
                                         'MAPI_E_NOT_ENOUGH_DISK
                                         Throw New FTOutOfDiskSpaceException(GetString("Errors", "ModifiedItemCopyDiskSpace"), tmpComException)
                                     End If

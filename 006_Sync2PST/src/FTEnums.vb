@@ -34,7 +34,7 @@ Public Enum FTTaskState
 End Enum
 
 ''' <summary>
-''' Values passed to FTTrayIcon.SetIcon: 1 animates, the others pick a still icon.
+''' Values passed to FTTrayIcon.SetIcon.
 ''' </summary>
 Public Enum TrayIconState
     EMPTY_MODE = 0

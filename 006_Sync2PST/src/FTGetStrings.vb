@@ -13,7 +13,7 @@ Module FTGetStrings
             Dim lang As String = String.Empty
             Dim EN_Language As String = "English.ini"
 10:         If FTMainVariables.ReadRegistryValue(0, "Software\braveBex\Sync2PST", "Lang", lang) = False Then
-20:             If FTMainVariables.ReadRegistryValue(1, "Software\braveBex\Sync2PST", "Lang", lang) = False Then
+20:             If FTMainVariables.ReadRegistryValue(RegKeys.HKEY_CURRENT_USER, "Software\braveBex\Sync2PST", "Lang", lang) = False Then
                     lang = "EN"
                 End If
             End If

@@ -355,7 +355,7 @@ Public Class FTMainSync
                                         ' sentinel.
                                         If TypeName(tempRowLeft(i)).ToLower = "integer" Then
                                             CurrentStep = 270
-                                            If tempRowLeft(i) = -2147221233 Then
+                                            If tempRowLeft(i) = MAPI_E_NOT_FOUND Then
                                                 CurrentStep = 280
                                                 Select Case TypeName(tempRowRight(i)).ToLower
                                                     Case "string"
@@ -377,7 +377,7 @@ Public Class FTMainSync
                                         CurrentStep = 320
                                         If TypeName(tempRowRight(i)).ToLower = "integer" Then
                                             CurrentStep = 322
-                                            If tempRowRight(i) = -2147221233 Then
+                                            If tempRowRight(i) = MAPI_E_NOT_FOUND Then
                                                 CurrentStep = 325
                                                 Select Case TypeName(tempRowLeft(i)).ToLower
                                                     Case "string"
@@ -762,13 +762,13 @@ Public Class FTMainSync
                 ' The cell arrives as Object and is converted to text when assigned to a String.
                 ' The sentinel is therefore compared in its string form. Example: -2147221233
                 ' becomes "-2147221233" and is then blanked.
-                If tmpCompanyNameLeft = (-2147221233).ToString Then
+                If tmpCompanyNameLeft = MAPI_E_NOT_FOUND.ToString Then
                     tmpCompanyNameLeft = ""
                 End If
 
                 Step1 = 429
                 tmpCompanyNameRight = RowRight
-                If tmpCompanyNameRight = (-2147221233).ToString Then
+                If tmpCompanyNameRight = MAPI_E_NOT_FOUND.ToString Then
                     tmpCompanyNameRight = ""
                 End If
             End If
@@ -790,7 +790,7 @@ Public Class FTMainSync
     ByRef Categories As Object, ByRef tempRowCategories As Object, ByRef Subject As Object)
         Try
             Sensitivity = tempRowSensitivity
-            If Sensitivity = -2147221233 Then
+            If Sensitivity = MAPI_E_NOT_FOUND Then
                 Sensitivity = 0
             End If
 
@@ -2041,7 +2041,7 @@ Public Class FTMainSync
                 End If
                 CurrentStep = 510
                 ' The result is 1 even when the direction kept the item out of the queue.
-                EqualsItems = 1
+                EqualsItems = FTMergeResult.LeftToRight
                 Exit Function
             End If
 
@@ -2083,7 +2083,7 @@ Public Class FTMainSync
                     tmpItem = Nothing
                 End If
                 CurrentStep = 650
-                EqualsItems = 2
+                EqualsItems = FTMergeResult.RightToLeft
                 Exit Function
             End If
 
@@ -2829,31 +2829,31 @@ Public Class FTMainSync
     ByRef Categories As Collection) As Object
         Try
             Select Case DefaultItemType
-                Case 1
+                Case FTItemType.Calendar
                     With SettingsCalendarFilter.Default
                         ' Example: SyncWeeks = 4 passes 28 days.
                         Return New FTAppointmentsFilter(Not .SyncPrivate, .SyncInLast, .SyncWeeks * 7,
                                                                   .SyncCatergoriesCheck, _
                                                                   ReverseCategories(Categories, .SyncCetegoriesString, Not .SyncCatergoriesCheck))
                     End With
-                Case 2
+                Case FTItemType.Contact
                     With SettingsContactFilter.Default
                         Return New FTContactsFilter(Not .SyncPrivate, .SyncCatergoriesCheck, _
                                                              ReverseCategories(Categories, .SyncCetegoriesString, Not .SyncCatergoriesCheck))
                     End With
-                Case 3
+                Case FTItemType.Task
                     With SettingsTaskFilter.Default
                         Return New FTTasksFilter(Not .SyncPrivate, .SyncDoNotCompleted,
                                                           .SyncCatergoriesCheck, _
                                                          ReverseCategories(Categories, .SyncCetegoriesString, Not .SyncCatergoriesCheck))
                     End With
-                Case 4
+                Case FTItemType.Journal
                     With SettingsJournalFilter.Default
                         Return New FTJournalFilter(Not .SyncPrivate, .SyncInLast, .SyncWeeks * 7, _
                             .SyncCatergoriesCheck, _
                            ReverseCategories(Categories, .SyncCetegoriesString, Not .SyncCatergoriesCheck))
                     End With
-                Case 0
+                Case FTItemType.Mail
                     With SettingsEmailFilter.Default
                         Return New FTMailsFilter(Not .SyncPrivate, .SyncInLast, .SyncWeeks * 7, .SyncCatergoriesCheck, _
                                                                           ReverseCategories(Categories, .SyncCetegoriesString, Not .SyncCatergoriesCheck))

@@ -126,7 +126,7 @@ Module FTMainVariables
     Public Function ReadRegistryValue(ByVal Key As Short, ByVal sKey As String, ByVal sKeyName As String, ByRef oNameValue As Object) As Boolean
         Try
             Select Case Key
-                Case 1 ' HKEY_CURRENT_USER
+                Case RegKeys.HKEY_CURRENT_USER
                     oNameValue = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\" & sKey, sKeyName, Nothing)
                 Case Else 'HKEY_LOCAL_MACHINE
                     oNameValue = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\" & sKey, sKeyName, Nothing)

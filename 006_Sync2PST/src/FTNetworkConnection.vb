@@ -94,11 +94,10 @@ Public Class FTNetworkConnection
             Pass1 = Nothing
             NetResourcess.dwType = FTNetworkConnection.RESOURCETYPE_ANY
 
-            ' The first try uses CONNECT_UPDATE_PROFILE. The retry uses 4104, which is
-            ' CONNECT_INTERACTIVE Or CONNECT_CMD_SAVECRED and allows a credential prompt. The
+            ' The first try uses CONNECT_UPDATE_PROFILE. The retry allows a credential prompt. The
             ' result of the retry is not checked.
-            If WNetAddConnection2(NetResourcess, Pass1, WS1, 1) <> 0 Then
-                WNetAddConnection2(NetResourcess, Pass1, WS1, 4104)
+            If WNetAddConnection2(NetResourcess, Pass1, WS1, CONNECT_UPDATE_PROFILE) <> NO_ERROR Then
+                WNetAddConnection2(NetResourcess, Pass1, WS1, CONNECT_INTERACTIVE Or CONNECT_CMD_SAVECRED)
             End If
 
         Catch ex As Exception

@@ -22,7 +22,7 @@ Public Class FTTrayIcon
             Timer.Interval = 150
             ' The timer must exist before this call, because the non-animated branch of SetIcon
             ' disables it.
-            SetIcon(0)
+            SetIcon(TrayIconState.EMPTY_MODE)
         Catch ex As Exception
             If Not ErrLog Is Nothing Then ErrLog.Log(Err(), ex.Message, "ClassIconTray_Init()", "")
         End Try

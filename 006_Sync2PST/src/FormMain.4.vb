@@ -587,7 +587,7 @@ Partial Public Class FormMain
         Try
             ' A manual start turns the open-PST warning back on.
             ShowOpenPSTWarning = True
-            StartSynchronization(1)
+            StartSynchronization(FTSyncDirection.LeftToRight)
         Catch ex As Exception
             If ErrLog IsNot Nothing Then ErrLog.Log(Err, ex.Message, "FormMain_ButtonRightSync_Click()")
         End Try

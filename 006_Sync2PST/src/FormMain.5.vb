@@ -97,9 +97,9 @@ Partial Public Class FormMain
             Select Case Direction
                 Case 0
                     Return My.Resources.sync2pst_sync2way_16x16
-                Case 1
+                Case FTSyncDirection.LeftToRight
                     Return My.Resources.sync2pst_syncright_16x16
-                Case 2
+                Case FTSyncDirection.RightToLeft
                     Return My.Resources.sync2pst_syncleft_16x16
                 Case Else
                     Return My.Resources.sync2pst_sync2way_16x16
@@ -179,7 +179,7 @@ Partial Public Class FormMain
                             s = String.Format(LanguageHelper.GetString(Me.Name, "MsgFileLocked"), ex.PstPath)
                         ElseIf ex.ErrorNumber = 5 Then
                             s = String.Format(LanguageHelper.GetString(Me.Name, "MsgAccessDenied"), ex.PstPath)
-                        ElseIf ex.ErrorNumber = &H8004010D Then
+                        ElseIf ex.ErrorNumber = MAPI_E_NOT_ENOUGH_DISK Then
                             s = String.Format(LanguageHelper.GetString(Me.Name, "NoDiskSpace"))
                         Else
                             s = String.Format(LanguageHelper.GetString(Me.Name, "MsgCantOpen"), ex.PstPath, ex.ErrorNumber.ToString)

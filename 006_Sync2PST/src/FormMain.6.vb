@@ -223,7 +223,7 @@ Partial Public Class FormMain
     Private Sub ButtonLeftSync_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonLeftSync.Click, LeftSyncToolStripMenuItem.Click
         Try
             ShowOpenPSTWarning = True
-            StartSynchronization(2)
+            StartSynchronization(FTSyncDirection.RightToLeft)
         Catch ex As Exception
             If ErrLog IsNot Nothing Then ErrLog.Log(Err, ex.Message, "FormMain_ButtonLeftSync_Click()")
         End Try

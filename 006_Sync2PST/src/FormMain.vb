@@ -180,7 +180,7 @@ Partial Public Class FormMain
             ButtonStopSync.Tag = 1
 
 6:          If Not TrayIcon Is Nothing Then
-                TrayIcon.SetIcon(1)
+                TrayIcon.SetIcon(TrayIconState.APPLY_CHANGES_MODE)
             End If
 
 5:          HideEnabledElements(False)

@@ -79,7 +79,7 @@ Module ModuleCategories
 
 				' If the MasterList value cannot be read, twenty localized default names are used
 				' instead.
-				If ReadRegistryValue(1, "Software\Microsoft\Office\" & OutlookVersion & ".0\Outlook\Categories", "MasterList", registryCategory) = True Then
+				If ReadRegistryValue(RegKeys.HKEY_CURRENT_USER, "Software\Microsoft\Office\" & OutlookVersion & ".0\Outlook\Categories", "MasterList", registryCategory) = True Then
 
 					' The name list is read two bytes per character using only the first byte of
 					' each pair, so m steps by 2. A byte of 59 ends a name.
