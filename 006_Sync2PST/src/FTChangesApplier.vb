@@ -184,20 +184,20 @@ Imports JaldaRel.Helpers.LanguageHelper
     End Function
 
     ''' <summary>
-    ''' Public total that includes new pairs. On any error, including a sum above Int32.MaxValue in
-    ''' CInt, it logs and returns 1, so a failure never yields 0.
+    ''' Public total that includes new pairs. On any error, including a sum above Int32.MaxValue, it
+    ''' logs and returns 1, so a failure never yields 0.
     ''' </summary>
     Public Function GetItemsCount() As Int64
         Try
-            Return CInt(FTMainVariables.NewPairsCollection.Count + FTMainVariables.DeletesLeftCollection.Count + _
+            Return FTMainVariables.NewPairsCollection.Count + FTMainVariables.DeletesLeftCollection.Count + _
                 FTMainVariables.DeletesRightCollection.Count + FTMainVariables.ModifiedItemsLeftCollection.Count + _
                 FTMainVariables.ModifiedItemsRightCollection.Count + FTMainVariables.NewItemsLeftCollection.Count + _
-                FTMainVariables.NewItemsRightCollection.Count)
+                FTMainVariables.NewItemsRightCollection.Count
         Catch ex As Exception
             If FTMainVariables.ErrLog Is Nothing = False Then
                 FTMainVariables.ErrLog.Log(Err, ex.Message, "ClassApplyChanges_ItemCount()", "")
             End If
-            Return CInt(1)
+            Return 1
         End Try
     End Function
 
@@ -342,7 +342,6 @@ Imports JaldaRel.Helpers.LanguageHelper
         Dim tmpRdoFolder As RDOFolder = Nothing
         Dim tmpRdoItem As RDOMail = Nothing
         Dim tmpRdoNewItem As RDOMail = Nothing
-        Dim tmpRdoFolderDefault As RDOFolder = Nothing
 
         ' Caches destination folders by the folder entry ID of the collection entry. One
         ' dictionary serves both loops.
@@ -374,7 +373,6 @@ Imports JaldaRel.Helpers.LanguageHelper
                                             ' entries, and unchecked entries count too.
                                             LoopCounter = 0
                                             FoldersDictionary.Clear()
-                                            Dim tmpCounterOfItems As Integer = 0
 
                                             For Each tmpItem As FTItem In FTMainVariables.NewItemsLeftCollection
                                                 ' Cancelling returns before Update and Commit. Rows
@@ -502,7 +500,6 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                             Catch ex As Exception
                                                                 Throw New Exception("Error adding item metadata to Database: " & ex.Message)
                                                             End Try
-                                                            tmpCounterOfItems += 1
                                                         End If
                                                     End With
                                                     tmpItem = Nothing
@@ -628,7 +625,6 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                             Catch ex As Exception
                                                                 Throw New Exception("Error adding item metadata to Database: " & ex.Message)
                                                             End Try
-                                                            tmpCounterOfItems += 1
                                                         End If
                                                     End With
                                                     tmpItem = Nothing
@@ -677,12 +673,10 @@ Imports JaldaRel.Helpers.LanguageHelper
             FTMainVariables.ReleaseComObject(tmpRdoFolder)
             FTMainVariables.ReleaseComObject(tmpRdoItem)
             FTMainVariables.ReleaseComObject(tmpRdoNewItem)
-            FTMainVariables.ReleaseComObject(tmpRdoFolderDefault)
 
             tmpRdoFolder = Nothing
             tmpRdoItem = Nothing
             tmpRdoNewItem = Nothing
-            tmpRdoFolderDefault = Nothing
 
             Try
                 GC.Collect()
@@ -713,7 +707,7 @@ Imports JaldaRel.Helpers.LanguageHelper
     ''' </summary>
     Private Sub ProcessDeletes(ByRef DeletedItems As Collection, ByRef Store As RDOStore, ByVal Chose As Int32, ByVal LeftDeletedItemsID As String, ByVal RightDeletedItemsID As String, ByVal SyncID As Int32)
         Dim tmpFTDelItem As FTDeletedItem
-        Dim tmpsDeletedItemEntryID As String = "-1"
+        Dim tmpRdoFolderEntryID As String = "-1"
 
         Dim tmpFTItemEntryID As String = ""
         Dim tmpFTItemID As Int64 = -1
@@ -725,14 +719,14 @@ Imports JaldaRel.Helpers.LanguageHelper
         Dim objDB As SQLiteDataReader
         Dim cmd As New SQLiteCommand
 
-        Dim cnn As SQLiteTransaction = Nothing
+        Dim trans As SQLiteTransaction = Nothing
 
         Dim IsDestSyncFolderDeletedItems As Boolean = False
 
-        Dim loConstrainedExecutionRegionSQLConnection As SQLiteConnection = Nothing
+        Dim cnn As SQLiteConnection = Nothing
         Try
-            loConstrainedExecutionRegionSQLConnection = FTDbProvider.GetSQLConnection()
-            With loConstrainedExecutionRegionSQLConnection
+            cnn = FTDbProvider.GetSQLConnection()
+            With cnn
                 If (.State <> ConnectionState.Open) Then
                     .Open()
                 End If
@@ -743,7 +737,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                 ' tblFolders, partners are deleted with flag 0; otherwise they are deleted with 1.
                 ' A failed check is logged and counts as not paired.
                 If Not String.IsNullOrEmpty(LeftDeletedItemsID) And Not String.IsNullOrEmpty(RightDeletedItemsID) Then
-                    Using attach_dest_items_deleted_check_command As SQLiteCommand = loConstrainedExecutionRegionSQLConnection.CreateCommand
+                    Using attach_dest_items_deleted_check_command As SQLiteCommand = cnn.CreateCommand
                         attach_dest_items_deleted_check_command.CommandText = "SELECT COUNT(*) FROM tblFolders WHERE SyncID = @SyncID AND Active = 1 AND EntryID1 = @EntryID1 AND EntryID2 = @EntryID2"
                         attach_dest_items_deleted_check_command.Parameters.AddWithValue("@SyncID", SyncID)
                         attach_dest_items_deleted_check_command.Parameters.AddWithValue("@EntryID1", LeftDeletedItemsID)
@@ -764,8 +758,8 @@ Imports JaldaRel.Helpers.LanguageHelper
                 End If
             End Try
 
-100:        If loConstrainedExecutionRegionSQLConnection Is Nothing = False Then
-110:            cnn = loConstrainedExecutionRegionSQLConnection.BeginTransaction()
+100:        If cnn Is Nothing = False Then
+110:            trans = cnn.BeginTransaction()
             Else
                 Throw New Exception("SQLConnection Is Nothing")
             End If
@@ -776,17 +770,17 @@ Imports JaldaRel.Helpers.LanguageHelper
                         ' The folder is looked up only when the entry's folder ID differs from the
                         ' last folder's entry ID, so consecutive entries from one folder share a
                         ' single lookup.
-                        If tmpsDeletedItemEntryID.Equals(tmpFTDelItem.FolderEntryID) = False Then
+                        If tmpRdoFolderEntryID.Equals(tmpFTDelItem.FolderEntryID) = False Then
                             Dim tmpProgessUpdateMessage As String = ""
                             If Chose = 1 Then
 129:                            tmpRdoFolder = StoreLeft.GetFolderFromID(tmpFTDelItem.FolderEntryID)
-130:                            tmpsDeletedItemEntryID = tmpRdoFolder.EntryID
+130:                            tmpRdoFolderEntryID = tmpRdoFolder.EntryID
                                 If Not tmpRdoFolder Is Nothing Then
                                     tmpProgessUpdateMessage = GetString("FormMain", "LabelStatus.Text.1.4") & " " & tmpRdoFolder.Name & " " & GetString("FormMain", "LabelStatus.Text.2.2")
                                 End If
                             Else
 131:                            tmpRdoFolder = StoreRight.GetFolderFromID(tmpFTDelItem.FolderEntryID)
-135:                            tmpsDeletedItemEntryID = tmpRdoFolder.EntryID
+135:                            tmpRdoFolderEntryID = tmpRdoFolder.EntryID
                                 If Not tmpRdoFolder Is Nothing Then
                                     tmpProgessUpdateMessage = GetString("FormMain", "LabelStatus.Text.1.4") & " " & tmpRdoFolder.Name & " " & GetString("FormMain", "LabelStatus.Text.2.1")
                                 End If
@@ -800,8 +794,8 @@ Imports JaldaRel.Helpers.LanguageHelper
                         ' Cancelling here still commits, in the Finally block, the row deletions
                         ' already done.
                         If CancellationPending = True Then Exit Sub
-137:                    If loConstrainedExecutionRegionSQLConnection Is Nothing = False Then
-140:                        cmd = loConstrainedExecutionRegionSQLConnection.CreateCommand()
+137:                    If cnn Is Nothing = False Then
+140:                        cmd = cnn.CreateCommand()
                         Else
                             Throw New Exception("SQLConnection Is Nothing")
                         End If
@@ -884,8 +878,8 @@ Imports JaldaRel.Helpers.LanguageHelper
                                 End Try
                             End If
                         End If
-380:                    If loConstrainedExecutionRegionSQLConnection Is Nothing = False Then
-390:                        cmd = loConstrainedExecutionRegionSQLConnection.CreateCommand()
+380:                    If cnn Is Nothing = False Then
+390:                        cmd = cnn.CreateCommand()
                         Else
                             Throw New Exception("SQLConnection Is Nothing")
                         End If
@@ -927,15 +921,15 @@ Imports JaldaRel.Helpers.LanguageHelper
             End If
         Finally
             Try
-                If cnn Is Nothing = False Then
+                If trans Is Nothing = False Then
                     ' This runs on every exit, including cancellation and errors, so the row
                     ' deletions done so far are always committed.
-                    cnn.Commit()
-                    cnn.Dispose()
+                    trans.Commit()
+                    trans.Dispose()
                 End If
             Catch
             End Try
-            If loConstrainedExecutionRegionSQLConnection IsNot Nothing Then loConstrainedExecutionRegionSQLConnection.Dispose()
+            If cnn IsNot Nothing Then cnn.Dispose()
 
             FTMainVariables.ReleaseComObject(tmpRdoFolder)
 
@@ -947,7 +941,7 @@ Imports JaldaRel.Helpers.LanguageHelper
             objDB = Nothing
             cmd = Nothing
 
-            cnn = Nothing
+            trans = Nothing
 
             tmpFTDelItem = Nothing
 
@@ -1102,14 +1096,14 @@ Imports JaldaRel.Helpers.LanguageHelper
                                             ' With Chose -1, it wins when Tag is 3, because 3 + -1
                                             ' = 2. Any other sum copies the Store2 item onto the
                                             ' Store1 item instead.
-                                            If CInt(tmpFTItem.Tag + Chose) = 2 Then
+                                            If tmpFTItem.Tag + Chose = 2 Then
                                                 '- MessageClass = Local - the Winner.
                                                 tmpRdoItemRight.CopyTo(tmpRdoItemLeft)
                                                 With tmpRdoItemLeft
                                                     .Fields(236912651) = False
                                                     .UnRead = tmpRdoItemRight.UnRead
                                                     .Save()
-                                                    Dim tmpImportance As Int64 = .Sensitivity
+                                                    Dim tmpSensitivity As Int64 = .Sensitivity
                                                     If tmpRdoFolderDefaultItemType = FTItemType.Task Then
                                                         Dim tmpStatus As Int32 = CInt(CObj(tmpRdoItemLeft).Status)
                                                     End If
@@ -1125,7 +1119,7 @@ Imports JaldaRel.Helpers.LanguageHelper
                                                     .Fields(236912651) = False
                                                     .UnRead = tmpRdoItemLeft.UnRead
                                                     .Save()
-                                                    Dim tmpImportance As Int64 = .Sensitivity
+                                                    Dim tmpSensitivity As Int64 = .Sensitivity
                                                     If tmpRdoFolderDefaultItemType = FTItemType.Task Then
 344:                                                    Dim tmpStatus As Int32 = CInt(CObj(tmpRdoItemRight).Status)
                                                     End If
@@ -1137,7 +1131,6 @@ Imports JaldaRel.Helpers.LanguageHelper
                                             Throw New Exception("(tmpRdoItemLeft Is Nothing) Or (tmpRdoItemRight Is Nothing) Is Nothing")
                                         End If
 
-                                        Dim tmpCategoriesCollection() As Object = tmpFTItem.Categories
                                         Dim tmpsSQLString As String
 
                                         With cmd
