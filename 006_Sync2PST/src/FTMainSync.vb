@@ -402,7 +402,7 @@ Public Class FTMainSync
                                         CurrentStep = 340
                                         If i = ColumnsCount Then
                                             CurrentStep = 350
-                                            Dim IsNew As Integer
+                                            Dim MergeResult As Integer
                                             CurrentStep = 352
                                             ' The trailer columns are read by fixed offsets, as
                                             ' passed below: Length - 7 the company name (used only
@@ -427,7 +427,7 @@ Public Class FTMainSync
                                                 ' flag word of 5 gives 0, and a flag word of 4 gives
                                                 ' 1. The filter dates go through HrLocalToGMT here,
                                                 ' while the modification times are passed as read.
-                                                IsNew = EqualsItems(RdoFolderLeft.FolderPath, RdoFolderLeft.DefaultItemType, SyncDirection, ctUtils.HrArrayToString(tempRowLeft(0)), NormalizeDate(tempRowLeft(1)), ctUtils.HrArrayToString(tempRowRight(0)), NormalizeDate(tempRowRight(1)), tempRowLeft(2), tempRowRight(2), FolderID, RdoFolderLeft.EntryID, RdoFolderRight.EntryID, SensitivityLeft, SensitivityRight, CategoriesLeft, CategoriesRight, CategoriesSettings, PrivateSync, CategoriesSync, CategoriesString, ifconflict, ctUtils.HrLocalToGMT(NormalizeDate(tempRowLeft(Columns.Length - 3))), ctUtils.HrLocalToGMT(NormalizeDate(tempRowRight(Columns.Length - 3))), tempRowLeft(Columns.Length - 4), CompanyNameLeft, CompanyNameRight, NormalizeMessageClass(tempRowLeft(Columns.Length - 2)), NormalizeMessageClass(tempRowRight(Columns.Length - 2)), IIf((tempRowLeft(Columns.Length - 1) And 1) = 1, 0, 1), IIf((tempRowRight(Columns.Length - 1) And 1) = 1, 0, 1))
+                                                MergeResult = EqualsItems(RdoFolderLeft.FolderPath, RdoFolderLeft.DefaultItemType, SyncDirection, ctUtils.HrArrayToString(tempRowLeft(0)), NormalizeDate(tempRowLeft(1)), ctUtils.HrArrayToString(tempRowRight(0)), NormalizeDate(tempRowRight(1)), tempRowLeft(2), tempRowRight(2), FolderID, RdoFolderLeft.EntryID, RdoFolderRight.EntryID, SensitivityLeft, SensitivityRight, CategoriesLeft, CategoriesRight, CategoriesSettings, PrivateSync, CategoriesSync, CategoriesString, ifconflict, ctUtils.HrLocalToGMT(NormalizeDate(tempRowLeft(Columns.Length - 3))), ctUtils.HrLocalToGMT(NormalizeDate(tempRowRight(Columns.Length - 3))), tempRowLeft(Columns.Length - 4), CompanyNameLeft, CompanyNameRight, NormalizeMessageClass(tempRowLeft(Columns.Length - 2)), NormalizeMessageClass(tempRowRight(Columns.Length - 2)), IIf((tempRowLeft(Columns.Length - 1) And 1) = 1, 0, 1), IIf((tempRowRight(Columns.Length - 1) And 1) = 1, 0, 1))
                                             Else
                                                 Throw New Exception("MAPIUtils Is Nothing")
                                             End If
@@ -439,11 +439,11 @@ Public Class FTMainSync
                                             ' that match FTMergeResult.LeftToRight and RightToLeft
                                             ' advance one side only. Every other result advances
                                             ' both rows and counts one progress step.
-                                            If IsNew = FTMergeResult.LeftToRight Then
+                                            If MergeResult = FTMergeResult.LeftToRight Then
                                                 CurrentStep = 380
                                                 GetRowLeft(tempTableLeft, tempRowLeft)
                                                 CurrentStep = 390
-                                            ElseIf IsNew = FTMergeResult.RightToLeft Then
+                                            ElseIf MergeResult = FTMergeResult.RightToLeft Then
                                                 CurrentStep = 400
                                                 GetRowRight(tempTableRight, tempRowRight)
                                             Else
@@ -795,7 +795,7 @@ Public Class FTMainSync
             End If
 
             If TypeName(Subject) = "Integer" Then
-                Subject = New String("")
+                Subject = ""
             End If
             If TypeName(tempRowCategories) = "Integer" Then
                 ReDim Categories(0)

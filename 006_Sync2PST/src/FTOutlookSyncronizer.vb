@@ -58,7 +58,7 @@ Public Class FTOutlookSyncronizer : Inherits BackgroundWorker
     ''' </summary>
     Public Sub New(ByVal ParentWindow As Integer)
         Me.ParentWindow = ParentWindow
-        Me.WorkerSupportsCancellation() = True
+        Me.WorkerSupportsCancellation = True
         Me.WorkerReportsProgress = True
     End Sub
 
@@ -217,7 +217,7 @@ Public Class FTOutlookSyncronizer : Inherits BackgroundWorker
 
         Dim a As Integer
         Dim DefaultFolder1, DefaultFolder2 As RDOFolder2
-        Dim DefaultFolders As String()
+        Dim FolderEntryIDs As String()
         Dim FolderPair As String
         Dim index As Integer
         Dim StoreLeft As RDOStore = Nothing
@@ -311,32 +311,32 @@ Public Class FTOutlookSyncronizer : Inherits BackgroundWorker
                             FolderPair = CStr(SyncParams.FoldersToSync(index))
 
                             a = 108
-                            DefaultFolders = FolderPair.Split(CChar("%"))
+                            FolderEntryIDs = FolderPair.Split(CChar("%"))
 
-                            If Not DefaultFolders(0) = "" Then
+                            If Not FolderEntryIDs(0) = "" Then
                                 ' A pair of the top folders (the trees' root nodes) stands for the
                                 ' stores: it is not compared; only its tblFolder record is updated,
                                 ' under the store IDs.
-                                If DefaultFolders(0) = StoreLeft.IPMRootFolder.EntryID Then
+                                If FolderEntryIDs(0) = StoreLeft.IPMRootFolder.EntryID Then
                                     Me.Synchronizer.UpdateTblFolder(StoreLeft.EntryID, StoreRight.EntryID, SyncParams.SyncID)
                                     GoTo NextIteration
                                 End If
 
 
                                 a = 110
-                                DefaultFolder1 = CType(StoreLeft.GetFolderFromID(DefaultFolders(0)), RDOFolder2)
+                                DefaultFolder1 = CType(StoreLeft.GetFolderFromID(FolderEntryIDs(0)), RDOFolder2)
                             Else : DefaultFolder1 = Nothing
                             End If
 
 
-                            If Not DefaultFolders(1) = "" Then
-                                If DefaultFolders(1) = StoreRight.IPMRootFolder.EntryID Then
+                            If Not FolderEntryIDs(1) = "" Then
+                                If FolderEntryIDs(1) = StoreRight.IPMRootFolder.EntryID Then
                                     Me.Synchronizer.UpdateTblFolder(StoreLeft.EntryID, StoreRight.EntryID, SyncParams.SyncID)
                                     GoTo NextIteration
                                 End If
 
                                 a = 120
-                                DefaultFolder2 = CType(StoreRight.GetFolderFromID(DefaultFolders(1)), RDOFolder2)
+                                DefaultFolder2 = CType(StoreRight.GetFolderFromID(FolderEntryIDs(1)), RDOFolder2)
 
                                 a = 130
                                 ' A folder missing on the left is created in the left store
@@ -435,7 +435,7 @@ NextIteration:
             StoreRight = Nothing
             DefaultFolder1 = Nothing
             DefaultFolder2 = Nothing
-            DefaultFolders = Nothing
+            FolderEntryIDs = Nothing
             ' Clearing the WithEvents field detaches its progress handler.
             Me.Synchronizer = Nothing
         End Try
@@ -1045,19 +1045,7 @@ NextIteration:
 
 #End Region 'Background Worker Class
 
-#Region "Class Constructors"
-#End Region 'Class Constructors
-
-#Region "Functions"
-#End Region 'Functions
-
-#Region "Class Destructors"
-#End Region 'Class Destructors
-
 #Region "Event Handlers"
-#End Region 'Event Handlers
-
-#Region "Classes"
 
     ''' <summary>
     ''' Forwards the inner progress to this worker, so the UI receives it on the thread that
@@ -1071,7 +1059,7 @@ NextIteration:
         ReportProgress(Value, UserState)
     End Sub
 
-#End Region 'Classes
+#End Region 'Event Handlers
 
 End Class
 
