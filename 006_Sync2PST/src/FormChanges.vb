@@ -91,12 +91,12 @@ Partial Public Class FormChanges
 170:                    i = DataGridViewChanges.Rows.Add
 180:                    With DataGridViewChanges.Rows(i)
 190:                        .Cells(0).Value = True
-200:                        .Cells(1).Value = SetImage(FolderItemType, dbItem.MessageClass)
+200:                        .Cells(1).Value = GetItemImage(FolderItemType, dbItem.MessageClass)
 210:                        .Cells(2).Value = FolderPath
 215:                        .Cells(3).Value = FolderPath 'because PATH is used also as SORTING option
 220:                        .Cells(6).Value = GetSyncAction(0) 'gets image for action "new item in LEFT pst file"
 225:                        .Cells(6).Tag = 0
-230:                        .Cells(7).Value = SetSubject(dbItem.RightSubject, dbItem.RightCompanyName, NoSubject)
+230:                        .Cells(7).Value = GetSubject(dbItem.RightSubject, dbItem.RightCompanyName, NoSubject)
 240:                        .Cells(8).Value = dbItem.EntryID
 245:                        .Tag = 0
                         End With
@@ -127,12 +127,12 @@ Partial Public Class FormChanges
 310:                    i = DataGridViewChanges.Rows.Add
 320:                    With DataGridViewChanges.Rows(i)
 330:                        .Cells(0).Value = True
-340:                        .Cells(1).Value = SetImage(FolderItemType, dbItem.MessageClass)
+340:                        .Cells(1).Value = GetItemImage(FolderItemType, dbItem.MessageClass)
 350:                        .Cells(2).Value = FolderPath
 355:                        .Cells(3).Value = FolderPath 'because PATH is used also as SORTING option
 357:                        .Cells(6).Value = GetSyncAction(1) 'gets image for action "new item in RIGHT pst file"
 358:                        .Cells(6).Tag = 1
-360:                        .Cells(4).Value = SetSubject(dbItem.LeftSubject, dbItem.LeftCompanyName, NoSubject)
+360:                        .Cells(4).Value = GetSubject(dbItem.LeftSubject, dbItem.LeftCompanyName, NoSubject)
 370:                        .Cells(5).Value = dbItem.EntryID
 375:                        .Tag = 1
                         End With
@@ -166,15 +166,15 @@ Partial Public Class FormChanges
 450:                i = DataGridViewChanges.Rows.Add
 460:                With DataGridViewChanges.Rows(i)
 470:                    .Cells(0).Value = True
-480:                    .Cells(1).Value = SetImage(FolderItemType, dbItem.MessageClass)
+480:                    .Cells(1).Value = GetItemImage(FolderItemType, dbItem.MessageClass)
 490:                    .Cells(2).Value = FolderPath
 495:                    .Cells(3).Value = FolderPath 'because PATH is used also as SORTING option
-500:                    .Cells(4).Value = SetSubject(dbItem.LeftSubject, dbItem.LeftCompanyName, NoSubject)
+500:                    .Cells(4).Value = GetSubject(dbItem.LeftSubject, dbItem.LeftCompanyName, NoSubject)
 503:                    .Cells(5).Value = dbItem.EntryID
 505:                    .Cells(6).Value = GetSyncAction(3) 'gets image for action "updated item"
 507:                    .Cells(6).Tag = 3
 515:                    dbItem.Tag = 3 'since DB item direction is left->right (2) it is necessary to invert it because it is right one that is synced.
-510:                    .Cells(7).Value = SetSubject(dbItem.RightSubject, dbItem.RightCompanyName, NoSubject)
+510:                    .Cells(7).Value = GetSubject(dbItem.RightSubject, dbItem.RightCompanyName, NoSubject)
 512:                    .Cells(8).Value = dbItem.PairEntryID
 514:                    .Tag = 2 'sync2PST item direction is left->right
                     End With
@@ -203,15 +203,15 @@ Partial Public Class FormChanges
 580:                i = DataGridViewChanges.Rows.Add
 590:                With DataGridViewChanges.Rows(i)
 600:                    .Cells(0).Value = True
-610:                    .Cells(1).Value = SetImage(FolderItemType, dbItem.MessageClass)
+610:                    .Cells(1).Value = GetItemImage(FolderItemType, dbItem.MessageClass)
 620:                    .Cells(2).Value = FolderPath
 625:                    .Cells(3).Value = FolderPath 'because PATH is used also as SORTING option
-630:                    .Cells(4).Value = SetSubject(dbItem.LeftSubject, dbItem.LeftCompanyName, NoSubject)
+630:                    .Cells(4).Value = GetSubject(dbItem.LeftSubject, dbItem.LeftCompanyName, NoSubject)
 632:                    .Cells(5).Value = dbItem.PairEntryID
 635:                    .Cells(6).Value = GetSyncAction(2) 'gets image for action "updated item"
 637:                    .Cells(6).Tag = 2
 649:                    dbItem.Tag = 2
-640:                    .Cells(7).Value = SetSubject(dbItem.RightSubject, dbItem.RightCompanyName, NoSubject)
+640:                    .Cells(7).Value = GetSubject(dbItem.RightSubject, dbItem.RightCompanyName, NoSubject)
 645:                    .Cells(8).Value = dbItem.EntryID
 648:                    .Tag = 3
                     End With
@@ -246,7 +246,7 @@ Partial Public Class FormChanges
 740:                    .Cells(1).Value = FormMain.ImageList1.Images.Item(FolderItemType)
 750:                    .Cells(2).Value = FolderPath
 755:                    .Cells(3).Value = FolderPath 'because PATH is used also as SORTING option
-760:                    .Cells(4).Value = SetSubject(dbDeletedItem.Subject, dbDeletedItem.CompanyName, NoSubject)
+760:                    .Cells(4).Value = GetSubject(dbDeletedItem.Subject, dbDeletedItem.CompanyName, NoSubject)
 762:                    .Cells(5).Value = dbDeletedItem.PairItemEntryID
 765:                    .Cells(6).Value = GetSyncAction(4) 'gets image for action "deleted item"
 767:                    .Cells(6).Tag = 4
@@ -281,7 +281,7 @@ Partial Public Class FormChanges
 875:                    .Cells(3).Value = FolderPath 'because PATH is used also as SORTING option
 877:                    .Cells(6).Value = GetSyncAction(4) 'gets image for action "deleted item"
 879:                    .Cells(6).Tag = 4
-880:                    .Cells(7).Value = SetSubject(dbDeletedItem.Subject, dbDeletedItem.CompanyName, NoSubject)
+880:                    .Cells(7).Value = GetSubject(dbDeletedItem.Subject, dbDeletedItem.CompanyName, NoSubject)
 890:                    .Cells(8).Value = dbDeletedItem.PairItemEntryID
 895:                    .Tag = 5
                     End With
@@ -309,7 +309,7 @@ Partial Public Class FormChanges
     ''' Image index 18 is used for distribution lists. A Nothing MessageClass raises on ToLower; the
     ''' error is logged and Nothing is returned, leaving the image cell empty.
     ''' </summary>
-    Private Function SetImage(ItemType As Int16, MessageClass As String) As System.Drawing.Image
+    Private Function GetItemImage(ItemType As Int16, MessageClass As String) As System.Drawing.Image
         Dim Image As System.Drawing.Image = Nothing
         Try
             'Distribution lists get their own image, otherwise the image of the item type is used
@@ -328,7 +328,7 @@ Partial Public Class FormChanges
     ''' Falls back from subject to company name to the NoSubject text. With the VB = operator a
     ''' Nothing string equals "", so Nothing takes the fallback too.
     ''' </summary>
-    Private Function SetSubject(Subject As String, CompanyName As String, NoSubject As String) As String
+    Private Function GetSubject(Subject As String, CompanyName As String, NoSubject As String) As String
         Try
 227:        If Subject = "" Then
                 If CompanyName = "" Then
@@ -353,7 +353,6 @@ Partial Public Class FormChanges
                                  ByRef FolderID As Long,
                                  ByRef FolderPath As String,
                                  ByRef FolderItemType As Int16)
-        Dim Folder As RDOFolder = Nothing
         Try
             If Item IsNot Nothing Then
                 ' Known default folders take their type from DefaultFolderCollection. Any other
@@ -379,8 +378,6 @@ Partial Public Class FormChanges
             If ErrLog IsNot Nothing Then ErrLog.Log(Err, ex.Message, "FormChanges_UpdateFolderInfo()", "")
             Throw New System.Exception("Error have been already logged in FormChanges_UpdateFolderInfo()")
         Finally
-            ReleaseComObject(Folder)
-            Folder = Nothing
             ' Forces a full collection and waits for finalizers so COM wrappers are finalized
             ' before returning. During loading this runs once per folder switch.
             GC.Collect()
@@ -455,7 +452,7 @@ Partial Public Class FormChanges
                 ReleaseComObject(Store1)
                 Store1 = Nothing
                 ReleaseComObject(Session1)
-                Store1 = Nothing
+                Session1 = Nothing
             End Try
             Try
                 If Session2 IsNot Nothing Then
@@ -466,7 +463,7 @@ Partial Public Class FormChanges
                 ReleaseComObject(Store2)
                 Store2 = Nothing
                 ReleaseComObject(Session2)
-                Store2 = Nothing
+                Session2 = Nothing
             End Try
         Catch 'do nothing, if not done in the formsProgressTask_Closed
         Finally

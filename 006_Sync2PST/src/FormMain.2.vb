@@ -12,7 +12,7 @@ Partial Public Class FormMain
 
 #Region "FillFolder"
 
-    Private Sub FillFolderList(ByRef thisTreeView As FTTreeView, ByRef tmpFolder As RDOStore)
+    Private Sub FillFolderList(ByRef thisTreeView As FTTreeView, ByRef Store As RDOStore)
         Dim i As Integer
         Dim tmpRDOFolders As RDOFolders = Nothing
         Dim tmpNode As TreeNode
@@ -20,7 +20,7 @@ Partial Public Class FormMain
             thisTreeView.SuspendLayout()
             Cursor = Cursors.WaitCursor
 
-            CreateDefaulFolderCollection(tmpFolder)
+            CreateDefaulFolderCollection(Store)
 
 100:
             'Wypełnienie drzewa folderów dla obu PST-ów
@@ -32,19 +32,19 @@ Partial Public Class FormMain
 120:
                     .Clear()
 130:
-                    If Not tmpFolder Is Nothing Then
+                    If Not Store Is Nothing Then
                         Try
 140:
-                            If tmpFolder.Default Then
+                            If Store.Default Then
 150:
-                                .Add(tmpFolder.IPMRootFolder.EntryID, tmpFolder.Name, 0).SelectedImageIndex = 0
+                                .Add(Store.IPMRootFolder.EntryID, Store.Name, 0).SelectedImageIndex = 0
                             Else
 160:
-                                .Add(tmpFolder.IPMRootFolder.EntryID, tmpFolder.Name, 1).SelectedImageIndex = 1
+                                .Add(Store.IPMRootFolder.EntryID, Store.Name, 1).SelectedImageIndex = 1
                             End If
                         Catch ex As Exception
 170:
-                            .Add(tmpFolder.EntryID, tmpFolder.Name, 1).SelectedImageIndex = 1
+                            .Add(Store.EntryID, Store.Name, 1).SelectedImageIndex = 1
                         End Try
                     Else
 180:
@@ -54,9 +54,9 @@ Partial Public Class FormMain
                 ' wypełnienie sekcji głównej dla obu PSTów
                 Application.DoEvents()
 190:
-                If Not tmpFolder Is Nothing Then
+                If Not Store Is Nothing Then
 200:
-                    tmpRDOFolders = tmpFolder.IPMRootFolder.Folders
+                    tmpRDOFolders = Store.IPMRootFolder.Folders
                 Else
 210:
                     Throw New Exception("tmpFolder Is Nothing")
@@ -75,7 +75,7 @@ Partial Public Class FormMain
                         For i = 1 To .Count
                             If Not FolderIsHidden(.Item(i)) Then
 250:
-                                tmpNode = thisTreeView.Nodes(tmpFolder.IPMRootFolder.EntryID)
+                                tmpNode = thisTreeView.Nodes(Store.IPMRootFolder.EntryID)
 260:
                                 Dim DefaultFolderType As Integer
                                 With .Item(i)
@@ -401,12 +401,12 @@ Partial Public Class FormMain
 
             TmpRdoStoreID = SettingsStoreID
 
-            Dim oldName = ""
+            Dim ErrDesc = ""
 
             ' A new store is not checked, since its file does not exist yet. CheckFile fills
-            ' oldName, which becomes the second argument of the message.
-            If CreateNewStore = False AndAlso CheckFile(FilePath, oldName) = False Then
-                Dim msg As String = String.Format(LanguageHelper.GetString(Me.Name, "MsgOpenErr"), FilePath, oldName)
+            ' ErrDesc, which becomes the second argument of the message.
+            If CreateNewStore = False AndAlso CheckFile(FilePath, ErrDesc) = False Then
+                Dim msg As String = String.Format(LanguageHelper.GetString(Me.Name, "MsgOpenErr"), FilePath, ErrDesc)
                 LabelSyncErrDescription.Text = msg
                 ToolTipError.SetToolTip(LabelSyncErrDescription, msg)
                 SetSyncErrorStatus()
@@ -439,17 +439,17 @@ Partial Public Class FormMain
                 ' The code -2147221223 is reported with the locked-file text and 5 with the
                 ' access-denied text. Any other number is shown inside the generic text.
                 If Err.Number = -2147221223 Then
-                    oldName = String.Format(LanguageHelper.GetString(Me.Name, "MsgFileLocked"), FilePath)
+                    ErrDesc = String.Format(LanguageHelper.GetString(Me.Name, "MsgFileLocked"), FilePath)
                 ElseIf Err.Number = 5 Then
-                    oldName = String.Format(LanguageHelper.GetString(Me.Name, "MsgAccessDenied"), FilePath)
+                    ErrDesc = String.Format(LanguageHelper.GetString(Me.Name, "MsgAccessDenied"), FilePath)
                 Else
-                    oldName = String.Format(LanguageHelper.GetString(Me.Name, "MsgCantOpen"), FilePath, Err.Number.ToString)
+                    ErrDesc = String.Format(LanguageHelper.GetString(Me.Name, "MsgCantOpen"), FilePath, Err.Number.ToString)
                 End If
-                LabelSyncErrDescription.Text = oldName
-                ToolTipError.SetToolTip(LabelSyncErrDescription, oldName)
+                LabelSyncErrDescription.Text = ErrDesc
+                ToolTipError.SetToolTip(LabelSyncErrDescription, ErrDesc)
                 SetSyncErrorStatus()
                 If ShowOpenPSTWarning Then
-                    MessageBox.Show(Me, oldName, Text, MessageBoxButtons.OK)
+                    MessageBox.Show(Me, ErrDesc, Text, MessageBoxButtons.OK)
                     ShowOpenPSTWarning = False
                 End If
                 If Not ErrLog Is Nothing Then

@@ -38,16 +38,16 @@ Partial Public Class FormMain
 
     ''' <summary>
     ''' Finds the node with the same path below the other tree's root and sets its tick.
-    ''' IgnoreCheckEvent is set to False just before, so the AfterCheck that the assignment raises
+    ''' AllowAddFolder is set to False just before, so the AfterCheck that the assignment raises
     ''' on the other tree is not mirrored back. A missing path does nothing.
     ''' </summary>
-    Private Sub CheckOtherTree(ByRef CheckedNode As TreeNode, ByRef SecondTree As JaldaRel.UI.FTTreeView, ByRef IgnoreCheckEvent As Boolean)
+    Private Sub CheckOtherTree(ByRef CheckedNode As TreeNode, ByRef SecondTree As JaldaRel.UI.FTTreeView, ByRef AllowAddFolder As Boolean)
         Dim FullPath As String = GetPathWithoutParent(CheckedNode.FullPath)
         If Not String.IsNullOrEmpty(FullPath) Then
             Dim SecondNode As TreeNode = GetNodeByPath(FullPath, SecondTree)
             If SecondNode IsNot Nothing Then
                 If SecondNode.Checked <> CheckedNode.Checked Then
-                    IgnoreCheckEvent = False
+                    AllowAddFolder = False
                     SecondNode.Checked = CheckedNode.Checked
                     If SecondNode.Checked <> CheckedNode.Checked Then SecondNode.Checked = CheckedNode.Checked
                 End If
@@ -85,15 +85,13 @@ Partial Public Class FormMain
     End Function
 
     Private Function GetNodeByName(ByVal Name As String, ByRef ParentNode As TreeNode) As TreeNode
-        Dim CurNode As TreeNode = Nothing
-
         For Each Node As TreeNode In ParentNode.Nodes
             If Node.Text = Name Then
                 Return Node
             End If
         Next
 
-        Return CurNode
+        Return Nothing
     End Function
 
     ''' <summary>
@@ -290,7 +288,7 @@ Partial Public Class FormMain
         Try
 100:        If TreeView IsNot Nothing Then
 110:            For Each Node In TreeView.Nodes
-120:                GetNode(Node, Value, Mark, TreeView.Nodes(0).Name)
+120:                SetCheckBoxesDeep(Node, Value, Mark, TreeView.Nodes(0).Name)
                     Application.DoEvents()
                 Next
             Else
@@ -305,7 +303,7 @@ Partial Public Class FormMain
 
     End Sub
 
-    Private Sub GetNode(ByRef Node As TreeNode, ByRef Value As Boolean, ByVal Mark As Boolean, ByVal ParentID As String)
+    Private Sub SetCheckBoxesDeep(ByRef Node As TreeNode, ByRef Value As Boolean, ByVal Mark As Boolean, ByVal ParentID As String)
         Dim InnerNode As TreeNode = Nothing
         Try
 100:        If Node IsNot Nothing Then
@@ -317,7 +315,7 @@ Partial Public Class FormMain
                     End If
                 End If
 170:            For Each InnerNode In Node.Nodes
-180:                GetNode(InnerNode, Value, Mark, "")
+180:                SetCheckBoxesDeep(InnerNode, Value, Mark, "")
                     Application.DoEvents()
                 Next
             Else

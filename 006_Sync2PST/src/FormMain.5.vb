@@ -10,8 +10,6 @@ Imports Redemption
 Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
-    'Required by the Windows Form Designer
-
     Private Sub SettingsToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SettingsToolStripMenuItem1.Click
         Try
             ' ShowDialog on a form that is already visible throws InvalidOperationException, so an
@@ -272,8 +270,7 @@ Partial Public Class FormMain
                         LabelLastSync.ForeColor = Color.Black
                         LastSyncTime = d
                         PictureBoxDirection.Visible = True
-                        Dim dir As Short = syncParams.SyncDirection
-160:                    PictureBoxDirection.Image = GetDirectionImage(dir)
+160:                    PictureBoxDirection.Image = GetDirectionImage(syncParams.SyncDirection)
 170:                    ButtonStopSync.Image = PictureBoxDirection.Image
 180:                    StartSyncToolStripMenuItem.Image = PictureBoxDirection.Image
 
