@@ -67,7 +67,7 @@ Public Class FormCalendarFilters
     End Sub
 
     Private Sub SaveSettings()
-        Dim StringTemp As String = ""
+        Dim Category As String = ""
         Dim StepNo As Integer
         Dim SetCalFlt As SettingsCalendarFilter
         Try
@@ -99,10 +99,10 @@ Public Class FormCalendarFilters
                 SetCalFlt.SyncCetegoriesString.Clear()
                 StepNo = 160
                 'Dodawanie tych kategorii, ktore nie sa zaznaczone
-                For Each StringTemp In ListBoxCategories.Items
-                    If Not ListBoxCategories.CheckedItems.Contains(StringTemp) Then
+                For Each Category In ListBoxCategories.Items
+                    If Not ListBoxCategories.CheckedItems.Contains(Category) Then
                         StepNo = 170
-                        SetCalFlt.SyncCetegoriesString.Add(StringTemp)
+                        SetCalFlt.SyncCetegoriesString.Add(Category)
                     End If
                 Next
             End If
@@ -114,7 +114,7 @@ Public Class FormCalendarFilters
         End Try
     End Sub
 
-    Private Sub CheckBoxSyncOnlyMails_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBoxExcludeWeeks.CheckedChanged
+    Private Sub CheckBoxExcludeWeeks_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBoxExcludeWeeks.CheckedChanged
         Try
             ' The week count is only editable while the limit is on. Setting Checked in
             ' FillSettings raises this handler only when the value changes.

@@ -83,7 +83,7 @@ Public Class FormJournalFilters
 
     Dim lWhere As Int32
     Dim lSettings As SettingsJournalFilter
-    Dim lString As String = ""
+    Dim Category As String = ""
 
     Try
       lWhere = 100
@@ -106,12 +106,12 @@ Public Class FormJournalFilters
         lWhere = 150
         lSettings.SyncCetegoriesString.Clear()
         lWhere = 160
-        For Each lString In ListBoxCategories.Items
+        For Each Category In ListBoxCategories.Items
           ' The list stores the categories that are not checked. For example, if A and B are
           ' checked out of A, B and C, only C is saved.
-          If ListBoxCategories.CheckedItems.Contains(lString) = False Then
+          If ListBoxCategories.CheckedItems.Contains(Category) = False Then
             lWhere = 170
-            lSettings.SyncCetegoriesString.Add(lString)
+            lSettings.SyncCetegoriesString.Add(Category)
           End If
         Next
       End If

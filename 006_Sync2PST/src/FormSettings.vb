@@ -292,28 +292,20 @@ Public Class FormSettings
                         .Time2Bool = CheckBoxTime2.Checked
                         .Time3Bool = CheckBoxTime3.Checked
 
-                        Dim sdt As DateTime
                         ' SpecifyKind only labels the picker value as local time. The clock value
                         ' itself is not shifted.
-                        sdt = DateTime.SpecifyKind(DateTimePickerTime1.Value, DateTimeKind.Local)
-                        .Time1 = sdt
-                        sdt = DateTime.SpecifyKind(DateTimePickerTime2.Value, DateTimeKind.Local)
-                        .Time2 = sdt
-                        sdt = DateTime.SpecifyKind(DateTimePickerTime3.Value, DateTimeKind.Local)
-                        .Time3 = sdt
+                        .Time1 = DateTime.SpecifyKind(DateTimePickerTime1.Value, DateTimeKind.Local)
+                        .Time2 = DateTime.SpecifyKind(DateTimePickerTime2.Value, DateTimeKind.Local)
+                        .Time3 = DateTime.SpecifyKind(DateTimePickerTime3.Value, DateTimeKind.Local)
                     ElseIf RadioButtonWeekly.Checked Then
                         .EveryLeft = NumericUpDown1.Value
                         .Time1Bool = CheckBoxTime1.Checked
                         .Time2Bool = CheckBoxTime2.Checked
                         .Time3Bool = CheckBoxTime3.Checked
 
-                        Dim sdt As DateTime
-                        sdt = DateTime.SpecifyKind(DateTimePickerTime1.Value, DateTimeKind.Local)
-                        .Time1 = sdt
-                        sdt = DateTime.SpecifyKind(DateTimePickerTime2.Value, DateTimeKind.Local)
-                        .Time2 = sdt
-                        sdt = DateTime.SpecifyKind(DateTimePickerTime3.Value, DateTimeKind.Local)
-                        .Time3 = sdt
+                        .Time1 = DateTime.SpecifyKind(DateTimePickerTime1.Value, DateTimeKind.Local)
+                        .Time2 = DateTime.SpecifyKind(DateTimePickerTime2.Value, DateTimeKind.Local)
+                        .Time3 = DateTime.SpecifyKind(DateTimePickerTime3.Value, DateTimeKind.Local)
 
                         .Sun = CheckBoxSun.Checked
                         .Mon = CheckBoxMon.Checked
@@ -325,9 +317,7 @@ Public Class FormSettings
                     ElseIf RadioButtonMonthly.Checked Then
                         .EveryLeft = NumericUpDown1.Value
 
-                        Dim sdt As DateTime
-                        sdt = DateTime.SpecifyKind(DateTimeAtTimeMonth.Value, DateTimeKind.Local)
-                        .TimeMonth = sdt
+                        .TimeMonth = DateTime.SpecifyKind(DateTimeAtTimeMonth.Value, DateTimeKind.Local)
 
                     End If
                 End If
