@@ -3,7 +3,7 @@ Imports JaldaRel.Licensing.Wrapper
 Public Class FTErrLogger
     Private alreadySent As Boolean
 
-    Public Sub Log(ByRef error_Renamed As ErrObject, Optional ByRef tDescription As String = "", Optional ByRef ErrProcedure As String = "", Optional Comments As String = "")
+    Public Sub Log(ByRef ErrorObject As ErrObject, Optional ByRef tDescription As String = "", Optional ByRef ErrProcedure As String = "", Optional Comments As String = "")
         Try
             If oLib4Team IsNot Nothing Then
                 If Not String.IsNullOrEmpty(Comments) Then
@@ -11,36 +11,36 @@ Public Class FTErrLogger
                     ' appended.
                     tDescription &= ": " & Comments
                 End If
-                If error_Renamed Is Nothing Then
+                If ErrorObject Is Nothing Then
                     ' Without an ErrObject there is no line number, so 0 is logged.
                     oLib4Team.LogMsg(tDescription, 0, ErrProcedure, ELogType.ltFiles, eLogLevel.ERROR)
                 Else
-                    oLib4Team.LogMsg(tDescription, error_Renamed.Erl, ErrProcedure, ELogType.ltFiles, eLogLevel.ERROR)
-                    error_Renamed.Clear()
+                    oLib4Team.LogMsg(tDescription, ErrorObject.Erl, ErrProcedure, ELogType.ltFiles, eLogLevel.ERROR)
+                    ErrorObject.Clear()
                 End If
             End If
         Catch
         End Try
     End Sub
 
-    Public Sub Critical(ByRef error_Renamed As ErrObject, Optional ByRef tDescription As String = "", Optional ByRef ErrProcedure As String = "", Optional Comments As String = "")
+    Public Sub Critical(ByRef ErrorObject As ErrObject, Optional ByRef tDescription As String = "", Optional ByRef ErrProcedure As String = "", Optional Comments As String = "")
         Try
             If oLib4Team IsNot Nothing Then
                 If Not String.IsNullOrEmpty(Comments) Then
                     tDescription &= ": " & Comments
                 End If
-                If error_Renamed Is Nothing Then
+                If ErrorObject Is Nothing Then
                     oLib4Team.LogMsg(tDescription, 0, ErrProcedure, ELogType.ltFiles, eLogLevel.Critical)
                 Else
-                    oLib4Team.LogMsg(tDescription, error_Renamed.Erl, ErrProcedure, ELogType.ltFiles, eLogLevel.Critical)
-                    error_Renamed.Clear()
+                    oLib4Team.LogMsg(tDescription, ErrorObject.Erl, ErrProcedure, ELogType.ltFiles, eLogLevel.Critical)
+                    ErrorObject.Clear()
                 End If
             End If
             ' Runs even when oLib4Team is Nothing, so the caller's error is always cleared.
-            If error_Renamed IsNot Nothing Then error_Renamed.Clear()
+            If ErrorObject IsNot Nothing Then ErrorObject.Clear()
             If (Not alreadySent) Then
                 If (AskForSend()) Then
-                    If oLib4Team IsNot Nothing Then Dim noot As Short = CShort(oLib4Team.ReportProblem())
+                    If oLib4Team IsNot Nothing Then oLib4Team.ReportProblem()
                 End If
                 ' Set whatever the answer, so the prompt appears at most once per logger instance.
                 alreadySent = True

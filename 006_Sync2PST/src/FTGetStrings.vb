@@ -7,11 +7,11 @@ Module FTGetStrings
         Dim result As String ' This is our value for Return
         Dim TempBuff As New StringBuilder(CInt(2 ^ 19)) ' Allocate the &H80000 Buffer for the Out
         Dim FilePath As String = ""
-        Dim FullString As Integer
+        Dim ValueLength As Integer
 
         Try
             Dim lang As String = String.Empty
-            Dim EN_Language As String = "English.ini"
+            Dim LanguageFile As String = "English.ini"
 10:         If FTMainVariables.ReadRegistryValue(0, "Software\braveBex\Sync2PST", "Lang", lang) = False Then
 20:             If FTMainVariables.ReadRegistryValue(RegKeys.HKEY_CURRENT_USER, "Software\braveBex\Sync2PST", "Lang", lang) = False Then
                     lang = "EN"
@@ -20,15 +20,15 @@ Module FTGetStrings
 
             Select Case lang
                 Case "DE"
-                    EN_Language = "German.ini"
+                    LanguageFile = "German.ini"
                 Case "FR"
-                    EN_Language = "French.ini"
+                    LanguageFile = "French.ini"
                 Case Else
-                    EN_Language = "English.ini"
+                    LanguageFile = "English.ini"
             End Select
 
-40:         If IO.File.Exists(IO.Path.Combine(My.Application.Info.DirectoryPath, EN_Language)) Then
-50:             FilePath = IO.Path.Combine(My.Application.Info.DirectoryPath, EN_Language)
+40:         If IO.File.Exists(IO.Path.Combine(My.Application.Info.DirectoryPath, LanguageFile)) Then
+50:             FilePath = IO.Path.Combine(My.Application.Info.DirectoryPath, LanguageFile)
             Else
                 FilePath = IO.Path.Combine(My.Application.Info.DirectoryPath, "English.ini")
 90:
@@ -38,17 +38,17 @@ Module FTGetStrings
 
             ' We call GetPrivateProfileString and use some error happens we will use simple value instead
 110:        Dim defaultValue As String = "<------->"
-            FullString = GetPrivateProfileString(Section, _
+            ValueLength = GetPrivateProfileString(Section, _
                                                  KeyName, _
                                                  defaultValue, _
                                                  TempBuff, _
                                                  TempBuff.Capacity, _
                                                  FilePath)
 
-            If (FullString <= 0 Or TempBuff.ToString = "<------->") And Not (lang.ToLower = "en") Then
+            If (ValueLength <= 0 Or TempBuff.ToString = "<------->") And Not (lang.ToLower = "en") Then
                 FilePath = IO.Path.Combine(My.Application.Info.DirectoryPath, "English.ini")
                 defaultValue = "<------->"
-                FullString = GetPrivateProfileString(Section, _
+                ValueLength = GetPrivateProfileString(Section, _
                                                      KeyName, _
                                                      defaultValue, _
                                                      TempBuff, _
@@ -56,8 +56,8 @@ Module FTGetStrings
                                                      FilePath)
             End If
 
-115:        If FullString > 0 Then
-120:            result = Replace(Left(TempBuff.ToString(), FullString), "\n", vbCr, 1, , vbTextCompare)
+115:        If ValueLength > 0 Then
+120:            result = Replace(Left(TempBuff.ToString(), ValueLength), "\n", vbCr, 1, , vbTextCompare)
 130:            result = Replace(result, "\t", " ", 1, , vbTextCompare)
             Else
 140:            result = ""

@@ -77,7 +77,7 @@ Public Class FTNetworkConnection
             Dim k As Integer
             k = NetworkPath.LastIndexOf("\")
             If k > 2 Then NetworkPath = NetworkPath.Substring(0, k)
-            Dim WS1, Pass1 As String
+            Dim UserName, Password As String
             Dim NetResourcess As FTNetworkConnection.NETRESOURCE
             NetResourcess = New FTNetworkConnection.NETRESOURCE
             With NetResourcess
@@ -90,14 +90,14 @@ Public Class FTNetworkConnection
             End With
 
             ' A null user name and password make Windows use the current user's credentials.
-            WS1 = Nothing
-            Pass1 = Nothing
+            UserName = Nothing
+            Password = Nothing
             NetResourcess.dwType = FTNetworkConnection.RESOURCETYPE_ANY
 
             ' The first try uses CONNECT_UPDATE_PROFILE. The retry allows a credential prompt. The
             ' result of the retry is not checked.
-            If WNetAddConnection2(NetResourcess, Pass1, WS1, CONNECT_UPDATE_PROFILE) <> NO_ERROR Then
-                WNetAddConnection2(NetResourcess, Pass1, WS1, CONNECT_INTERACTIVE Or CONNECT_CMD_SAVECRED)
+            If WNetAddConnection2(NetResourcess, Password, UserName, CONNECT_UPDATE_PROFILE) <> NO_ERROR Then
+                WNetAddConnection2(NetResourcess, Password, UserName, CONNECT_INTERACTIVE Or CONNECT_CMD_SAVECRED)
             End If
 
         Catch ex As Exception

@@ -100,15 +100,15 @@ Public Module FTPasswordProvider
         Return result
     End Function
 
-    Public Function IsPstPasswordProtected(ByVal Exception As String) As String
+    Public Function IsPstPasswordProtected(ByVal ExceptionMessage As String) As String
         Dim result As Boolean = False
         Try
-            If String.IsNullOrEmpty(Exception) Then Return False
+            If String.IsNullOrEmpty(ExceptionMessage) Then Return False
 
-            Dim ulContextPosition As Integer = Exception.LastIndexOf("ulContext")
+            Dim ulContextPosition As Integer = ExceptionMessage.LastIndexOf("ulContext")
             Dim ulContextString As String = ""
             If ulContextPosition > 0 Then
-                ulContextString = Exception.Substring(ulContextPosition)
+                ulContextString = ExceptionMessage.Substring(ulContextPosition)
             Else
                 Return False
             End If

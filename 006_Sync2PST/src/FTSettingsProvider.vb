@@ -72,9 +72,9 @@ Public Class FTSettingsProvider
                     Return System.Windows.Forms.Application.ProductName
                 Else
                     ' Return the executable's name without its extension
-                    Dim dirInfo As New FileInfo(System.Windows.Forms.Application.ExecutablePath)
+                    Dim exeInfo As New FileInfo(System.Windows.Forms.Application.ExecutablePath)
                     ' For example, "Sync2PST.exe" with extension ".exe" yields "Sync2PST".
-                    Return dirInfo.Name.Substring(0, dirInfo.Name.Length - dirInfo.Extension.Length)
+                    Return exeInfo.Name.Substring(0, exeInfo.Name.Length - exeInfo.Extension.Length)
                 End If
             Catch ex As Exception
                 If ErrLog IsNot Nothing Then

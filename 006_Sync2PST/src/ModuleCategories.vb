@@ -46,7 +46,7 @@ Module ModuleCategories
 		Dim tmp As New Collection
 		Dim tmpCategory As String = ""
 		Dim objRDOFolder As Redemption.RDOFolder = Nothing
-		Dim objStores As Redemption.RDOSession = Nothing
+		Dim objSession As Redemption.RDOSession = Nothing
 		Dim strXML As Object
 		Dim configurationString As String = ""
 		Dim xmlDoc As Xml.XmlDocument
@@ -58,18 +58,18 @@ Module ModuleCategories
 			' A version of -1 is resolved by opening a session and reading it. Below 12, the
 			' session is closed again, and the registry path is used.
 			If ((OutlookVersion = -1) Or (OutlookVersion >= 12)) Then
-190:			objStores = New Redemption.RDOSession
+190:			objSession = New Redemption.RDOSession
 
-200:			If Not objStores.LoggedOn Then
-210:				objStores.Logon()
+200:			If Not objSession.LoggedOn Then
+210:				objSession.Logon()
 				End If
 
-420:			OutlookVersion = objStores.OutlookVersion.Substring(0, objStores.OutlookVersion.IndexOf("."))
+420:			OutlookVersion = objSession.OutlookVersion.Substring(0, objSession.OutlookVersion.IndexOf("."))
 
 430:			If OutlookVersion < 12 Then
-440:				If objStores.LoggedOn Then
-450:					objStores.Logoff()
-460:					objStores = Nothing
+440:				If objSession.LoggedOn Then
+450:					objSession.Logoff()
+460:					objSession = Nothing
 					End If
 				End If
 			End If
@@ -118,7 +118,7 @@ Module ModuleCategories
 				End If
 			Else
 				'Nowa metoda dla outlook '2007
-220:			objRDOFolder = objStores.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar)
+220:			objRDOFolder = objSession.GetDefaultFolder(Redemption.rdoDefaultFolders.olFolderCalendar)
 
 230:			For Each objHiddenItem In objRDOFolder.HiddenItems
 240:				If objHiddenItem.MessageClass.Equals("IPM.Configuration.CategoryList") Then
@@ -172,11 +172,11 @@ Module ModuleCategories
 			If Not ErrLog Is Nothing Then Call ErrLog.Log(Err, ex.Message, "ModuleCategories_GetCategories()", "")
 		Finally
 
-			' objStores is Nothing on the registry path or if creation failed. The empty Catch
+			' objSession is Nothing on the registry path or if creation failed. The empty Catch
 			' absorbs the resulting exception.
 			Try
-350:			If objStores.LoggedOn Then
-360:				objStores.Logoff()
+350:			If objSession.LoggedOn Then
+360:				objSession.Logoff()
 				End If
 			Catch
 			End Try
@@ -184,8 +184,8 @@ Module ModuleCategories
 			ReleaseComObject(objRDOFolder)
 			objRDOFolder = Nothing
 
-			ReleaseComObject(objStores)
-			objStores = Nothing
+			ReleaseComObject(objSession)
+			objSession = Nothing
 			' Forces release of the remaining COM wrappers so the Outlook session is not kept
 			' alive.
 			GC.Collect()
@@ -198,12 +198,8 @@ Module ModuleCategories
 
 	' funkcja konwertująca binarne odczyty na tekst
 	Private Function Decode(ByVal arr) As String
-		Dim tmp As String = ""
-
 		' The list is UTF-8, so a letter of several bytes gives one character.
-		tmp = System.Text.Encoding.UTF8.GetString(arr)
-
-		Return tmp
+		Return System.Text.Encoding.UTF8.GetString(arr)
 	End Function
 
 End Module

@@ -27,11 +27,11 @@ Public Class IndexingWorker
     ''' <summary>
     ''' True means no indexing run is active. IsRunning returns the opposite.
     ''' </summary>
-    Private _m_workerCompletedIndexing As Boolean = True
+    Private _WorkerCompletedIndexing As Boolean = True
 
     Public ReadOnly Property IsRunning() As Boolean
         Get
-            Return Not m_workerCompletedIndexing
+            Return Not WorkerCompletedIndexing
         End Get
     End Property
 
@@ -62,12 +62,12 @@ Public Class IndexingWorker
         End Set
     End Property
 
-    Private Property m_workerCompletedIndexing() As Boolean
+    Private Property WorkerCompletedIndexing() As Boolean
         Get
-            Return _m_workerCompletedIndexing
+            Return _WorkerCompletedIndexing
         End Get
         Set(ByVal value As Boolean)
-            _m_workerCompletedIndexing = value
+            _WorkerCompletedIndexing = value
         End Set
     End Property
 
@@ -128,14 +128,14 @@ Public Class IndexingWorker
     Private Sub Run()
         ' The flag is cleared before RunWorkerAsync, so a second call cannot start another run. It
         ' is restored if starting throws.
-        If m_workerCompletedIndexing() AndAlso queue.Count > 0 And Not CancellationPending And Not worker.IsBusy Then
+        If WorkerCompletedIndexing AndAlso queue.Count > 0 And Not CancellationPending And Not worker.IsBusy Then
             Try
-                m_workerCompletedIndexing = False
+                WorkerCompletedIndexing = False
                 FinishedAdding = False
                 resultException = Nothing
                 worker.RunWorkerAsync()
             Catch ex As Exception
-                m_workerCompletedIndexing = True
+                WorkerCompletedIndexing = True
             End Try
         End If
     End Sub
@@ -143,7 +143,7 @@ Public Class IndexingWorker
     Public Sub WaitForFinish()
         FinishedAdding = True
 
-        While Not m_workerCompletedIndexing
+        While Not WorkerCompletedIndexing
             Thread.Sleep(500)
             ' DoEvents keeps the message loop running, which RunWorkerCompleted needs when the
             ' worker was started from the UI thread.
@@ -163,7 +163,7 @@ Public Class IndexingWorker
         End If
         ' This is set after resultException, so WaitForFinish sees the error as soon as its loop
         ' exits.
-        m_workerCompletedIndexing = True
+        WorkerCompletedIndexing = True
     End Sub
 
 End Class
