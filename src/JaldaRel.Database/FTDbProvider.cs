@@ -137,57 +137,50 @@ namespace JaldaRel.Database
         /// </summary>
         private static void CreateDB()
         {
-            try
+            using (var conn = GetSQLConnection())
             {
-                using (var conn = GetSQLConnection())
+                conn.Open();
+                using (var tranCre = conn.BeginTransaction())
                 {
-                    conn.Open();
-                    using (var tranCre = conn.BeginTransaction())
+                    try
                     {
-                        try
+                        SQLiteCommand cmd;
+                        using (cmd = conn.CreateCommand())
                         {
-                            SQLiteCommand cmd;
-                            using (cmd = conn.CreateCommand())
+                            //tblSync OL custom folder sync
+                            ExecuteNonQuery(ref cmd, "CREATE TABLE IF NOT EXISTS tblSync (ID INTEGER PRIMARY KEY AUTOINCREMENT, PstID1 TEXT DEFAULT \"\", PstID2 TEXT DEFAULT \"\", SyncType INTEGER, LastSyncTime INTEGER);");
+                            ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblSync_PstID1_index on tblSync (PstID1);");
+                            ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblSync_PstID2_index on tblSync (PstID2);");
+                            ExecuteNonQuery(ref cmd, "CREATE UNIQUE INDEX IF NOT EXISTS tblSync_ID_index on tblSync (ID ASC);");
+                            //tblFolders OL folders
+                            ExecuteNonQuery(ref cmd, "CREATE TABLE IF NOT EXISTS tblFolders (ID INTEGER PRIMARY KEY AUTOINCREMENT, EntryID1 TEXT DEFAULT \"\", EntryID2 TEXT DEFAULT \"\", SyncID INTEGER DEFAULT \"\", Active INTEGER);");
+                            ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblFolders_PstID1_index on tblFolders (EntryID1);");
+                            ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblFolders_PstID2_index on tblFolders (EntryID2);");
+                            ExecuteNonQuery(ref cmd, "CREATE UNIQUE INDEX IF NOT EXISTS tblFolders_ID_index on tblFolders (ID ASC);");
+                            //tblItems Mail items
+                            ExecuteNonQuery(ref cmd, "CREATE TABLE IF NOT EXISTS tblItems (ID INTEGER PRIMARY KEY AUTOINCREMENT, EntryID1 TEXT DEFAULT \"\", Subject1 TEXT DEFAULT \"\", CompanyName1 TEXT DEFAULT \"\", LastModificationTime1 INTEGER, Read2 INTEGER, EntryID2 TEXT DEFAULT \"\", Subject2 TEXT DEFAULT \"\", CompanyName2 TEXT DEFAULT \"\", LastModificationTime2 INTEGER, Read1 INTEGER DEFAULT 0, FolderID INTEGER, UnRead INTEGER DEFAULT -1);");
+                            ExecuteNonQuery(ref cmd, "CREATE UNIQUE INDEX IF NOT EXISTS tblItems_ID_index on tblItems (ID ASC);");
+                            ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblItems_EntryID1_index on tblItems (EntryID1);");
+                            ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblItems_EntryID2_index on tblItems (EntryID2);");
+                            //tblStores PST password
+                            ExecuteNonQuery(ref cmd, "CREATE TABLE IF NOT EXISTS tblStores (ID INTEGER PRIMARY KEY AUTOINCREMENT, FilePath TEXT, Password TEXT);");
+                            ExecuteNonQuery(ref cmd, "CREATE UNIQUE INDEX IF NOT EXISTS tblStores_ID_index on tblStores (ID ASC);");
+                            try
                             {
-                                //tblSync OL custom folder sync
-                                ExecuteNonQuery(ref cmd, "CREATE TABLE IF NOT EXISTS tblSync (ID INTEGER PRIMARY KEY AUTOINCREMENT, PstID1 TEXT DEFAULT \"\", PstID2 TEXT DEFAULT \"\", SyncType INTEGER, LastSyncTime INTEGER);");
-                                ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblSync_PstID1_index on tblSync (PstID1);");
-                                ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblSync_PstID2_index on tblSync (PstID2);");
-                                ExecuteNonQuery(ref cmd, "CREATE UNIQUE INDEX IF NOT EXISTS tblSync_ID_index on tblSync (ID ASC);");
-                                //tblFolders OL folders
-                                ExecuteNonQuery(ref cmd, "CREATE TABLE IF NOT EXISTS tblFolders (ID INTEGER PRIMARY KEY AUTOINCREMENT, EntryID1 TEXT DEFAULT \"\", EntryID2 TEXT DEFAULT \"\", SyncID INTEGER DEFAULT \"\", Active INTEGER);");
-                                ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblFolders_PstID1_index on tblFolders (EntryID1);");
-                                ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblFolders_PstID2_index on tblFolders (EntryID2);");
-                                ExecuteNonQuery(ref cmd, "CREATE UNIQUE INDEX IF NOT EXISTS tblFolders_ID_index on tblFolders (ID ASC);");
-                                //tblItems Mail items
-                                ExecuteNonQuery(ref cmd, "CREATE TABLE IF NOT EXISTS tblItems (ID INTEGER PRIMARY KEY AUTOINCREMENT, EntryID1 TEXT DEFAULT \"\", Subject1 TEXT DEFAULT \"\", CompanyName1 TEXT DEFAULT \"\", LastModificationTime1 INTEGER, Read2 INTEGER, EntryID2 TEXT DEFAULT \"\", Subject2 TEXT DEFAULT \"\", CompanyName2 TEXT DEFAULT \"\", LastModificationTime2 INTEGER, Read1 INTEGER DEFAULT 0, FolderID INTEGER, UnRead INTEGER DEFAULT -1);");
-                                ExecuteNonQuery(ref cmd, "CREATE UNIQUE INDEX IF NOT EXISTS tblItems_ID_index on tblItems (ID ASC);");
-                                ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblItems_EntryID1_index on tblItems (EntryID1);");
-                                ExecuteNonQuery(ref cmd, "CREATE INDEX IF NOT EXISTS tblItems_EntryID2_index on tblItems (EntryID2);");
-                                //tblStores PST password
-                                ExecuteNonQuery(ref cmd, "CREATE TABLE IF NOT EXISTS tblStores (ID INTEGER PRIMARY KEY AUTOINCREMENT, FilePath TEXT, Password TEXT);");
-                                ExecuteNonQuery(ref cmd, "CREATE UNIQUE INDEX IF NOT EXISTS tblStores_ID_index on tblStores (ID ASC);");
-                                try
-                                {
-                                    ExecuteNonQuery(ref cmd, "ALTER TABLE tblItems ADD COLUMN UnRead Integer Default -1;");
-                                }
-                                catch (Exception)
-                                {//update tblItems only if not exists
-                                }
+                                ExecuteNonQuery(ref cmd, "ALTER TABLE tblItems ADD COLUMN UnRead Integer Default -1;");
                             }
-                            tranCre.Commit();
+                            catch (Exception)
+                            {//update tblItems only if not exists
+                            }
                         }
-                        catch (Exception)
-                        {
-                            tranCre.Rollback();
-                            throw;
-                        }
+                        tranCre.Commit();
+                    }
+                    catch (Exception)
+                    {
+                        tranCre.Rollback();
+                        throw;
                     }
                 }
-            }
-            catch (Exception)
-            {
-                throw;
             }
         }
 
